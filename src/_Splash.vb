@@ -6,9 +6,9 @@ Public Class _Splash
         Label2.Text = General.ProductType & " " & General.ProductVer
         Label3.Text = General.ProductVendor
 
-        ' Image.FromFile throws if splash.jpg or logo.jpg is missing from the General.App folder.
-        PictureBox2.Image = System.Drawing.Image.FromFile(General.App & "\splash.jpg")
-        PictureBox4.Image = System.Drawing.Image.FromFile(General.App & "\logo.jpg")
+        ' Image.FromStream throws if splash.jpg or logo.jpg is missing from the General.App folder.
+        PictureBox2.Image = System.Drawing.Image.FromStream(System.IO.File.OpenRead(General.App & "\splash.jpg"))
+        PictureBox4.Image = System.Drawing.Image.FromStream(System.IO.File.OpenRead(General.App & "\logo.jpg"))
     End Sub
 
     Private Sub Timer1_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer1.Tick
