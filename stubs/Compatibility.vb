@@ -6,7 +6,7 @@ Namespace Global.Microsoft.VisualBasic.Compatibility.VB6
         ''' The folder of the running exe, without a trailing separator.
         ''' </summary>
         Public Shared Function GetPath() As String
-            Return Global.System.IO.Path.GetDirectoryName(Global.System.Reflection.Assembly.GetEntryAssembly().Location)
+            Return Global.System.IO.Path.GetDirectoryName(GetType(Support).Assembly.Location)
         End Function
     End Class
 End Namespace

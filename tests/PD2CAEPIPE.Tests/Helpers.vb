@@ -1,0 +1,61 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the tests share: the shipped install folder, a fresh copy of it, and the closing of modal
+''' dialogs, which a WinForms Timer started before the call does from inside their message loop.
+''' </summary>
+Friend Module Helpers
+    ''' <summary>
+    ''' The build copies the install folder beside the exe, and the exe beside the tests.
+    ''' </summary>
+    Friend ReadOnly Shipped As String = Path.GetDirectoryName(GetType(_MainForm).Assembly.Location)
+
+    ''' <summary>
+    ''' A new folder holding a copy of the shipped install folder (or an empty one).
+    ''' </summary>
+    Friend Function NewInstall(Optional ByVal Copy As Boolean = True) As String
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), "pd2caepipe-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Folder)
+        If Copy Then
+            For Each Item As String In {"product.ini", "Info.txt", "Config.ini", "Codedb.mdb", "SupportType.mdb", "splash.jpg", "logo.jpg", "setup", "Materials", "manuals"}
+                Dim Source As String = Path.Combine(Shipped, Item)
+                If File.Exists(Source) Then File.Copy(Source, Path.Combine(Folder, Item))
+                If Directory.Exists(Source) Then My.Computer.FileSystem.CopyDirectory(Source, Path.Combine(Folder, Item))
+            Next
+        End If
+        Return Folder
+    End Function
+
+    ''' <summary>
+    ''' Runs Action and returns the text of each modal dialog it opened, closing each one.
+    ''' </summary>
+    Friend Function Dialogs(ByVal Action As Action) As List(Of String)
+        Dim Texts As New List(Of String)
+        Dim Closer As New Timer With {.Interval = 50}
+        AddHandler Closer.Tick, Sub()
+                                    For Each Dialog As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                        If Dialog.Modal Then
+                                            Texts.Add(DialogText(Dialog))
+                                            Dialog.Close()
+                                        End If
+                                    Next
+                                End Sub
+        Closer.Start()
+        Try
+            Action()
+        Finally
+            Closer.Stop()
+            Closer.Dispose()
+        End Try
+        Return Texts
+    End Function
+
+    ''' <summary>
+    ''' A message box keeps its text in a field; an input box shows it in its controls.
+    ''' </summary>
+    Private Function DialogText(ByVal Dialog As Form) As String
+        Dim Field As Reflection.FieldInfo = Dialog.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If Field IsNot Nothing Then Return CStr(Field.GetValue(Dialog))
+        Return String.Join(" ", Dialog.Controls.Cast(Of Control).Select(Function(C) C.Text))
+    End Function
+End Module

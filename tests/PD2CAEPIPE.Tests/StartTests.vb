@@ -1,0 +1,34 @@
+''' <summary>
+''' J1: the start, as main runs it, on the shipped install folder of the PDS edition.
+''' </summary>
+Public Class StartTests
+    <Fact>
+    Public Sub StartReadsTheInstallFolderAndFillsTheMainWindow()
+        App = Shipped
+        arguments = {""}
+        ReadInfoTxt()
+        ReadProductIni()
+        Assert.True(InitProduct())
+        Assert.Equal("PDS2CAEPIPE", PrName)
+        Assert.Equal(PDS2KP, pcode)
+        Assert.Equal("localhost", masterserver)
+        Assert.Equal("Plant Design to CAEPIPE Translator", ProductDesc)
+        Assert.Equal("(for PDS )", ProductVendor)
+        Mainform._MainForm_Load(Nothing, Nothing)
+        Assert.Equal("901", Mainform.MinAncNode.Text)
+        Assert.Equal(App & "\Materials", DataBase.MaterialPath)
+        Assert.Equal({"Select", "B31.1", "B31.3", "EN13480"}, Mainform.cmbcode.Items.Cast(Of String).ToArray())
+        Assert.Equal("PDS2CAEPIPE 1.0", Mainform.PrdctVer.Text)
+        Assert.Equal("Serial No: 00001", Mainform.SrNo.Text)
+    End Sub
+
+    <Fact>
+    Public Sub AnEmptyInstallFolderNamesNoProduct()
+        App = NewInstall(Copy:=False)
+        arguments = {""}
+        Dim Result As Boolean = True
+        Dim Shown As List(Of String) = Dialogs(Sub() Result = InitProduct())
+        Assert.False(Result)
+        Assert.Equal({"Cannot determine the Product. Contact Program vendor for details"}, Shown)
+    End Sub
+End Class
