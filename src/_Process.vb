@@ -420,7 +420,7 @@ Public Class _Process
                     T = KPLoads(nload).T1 And _
                     Loads(i).Specific_Gravity = KPLoads(nload).Specific_Gravity Then Return (nload)
             Else
-                If Loads(i).T1 = 0 Or Loads(i).T3 < NegativeTemp Then
+                If Loads(i).T1 = 0 Or Loads(i).T1 < NegativeTemp Then
                     T = DefaultTemp
                 Else
                     T = Loads(i).T1
@@ -844,7 +844,7 @@ Public Class _Process
             End If
             ' When a deleted element started a run, the next element becomes the run start so that
             ' its from node still receives a number.
-            If KPElem(i).Deleted = True And KPElem(i).DefFromNode = True And (i + 1) < KPElem.GetUpperBound(0) Then
+            If KPElem(i).Deleted = True And KPElem(i).DefFromNode = True And (i + 1) <= KPElem.GetUpperBound(0) Then
                 If KPElem(i + 1).DefFromNode = False Then
                     KPElem(i + 1).DefFromNode = True
                 End If

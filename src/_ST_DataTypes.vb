@@ -866,7 +866,7 @@ Public Class _ST_DataTypes
                 DefineSupportBlock(i)
                 KPData(numDtypes).Dtype = "USERHANGER"
                 KPData(numDtypes).pDtype = New _ST_User_Hanger
-                KPData(numDtypes).pDtype.assign(Node)
+                KPData(numDtypes).pDtype.assign(Node, Supptype)
                 KPData(numDtypes).pEtype.assign(numDtypes)
             Case "USERSIF"
                 'case for User SIF

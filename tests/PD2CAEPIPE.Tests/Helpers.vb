@@ -59,3 +59,58 @@ Friend Module Helpers
         Return String.Join(" ", Dialog.Controls.Cast(Of Control).Select(Function(C) C.Text))
     End Function
 End Module
+
+''' <summary>
+''' The translation as Run (btnTransfer_Click) joins it behind the licence check.
+''' </summary>
+Friend Module Translation
+    Friend ReadOnly Data As String = Path.Combine(Path.GetDirectoryName(GetType(Translation).Assembly.Location), "data")
+
+    ''' <summary>
+    ''' Starts the edition of the install folder Folder (a new copy of the shipped one by default)
+    ''' as main does, with the form loaded.
+    ''' </summary>
+    Friend Sub Start(Optional ByVal Folder As String = Nothing, Optional ByVal Args As String() = Nothing)
+        App = If(Folder, NewInstall())
+        arguments = If(Args, {""})
+        LicenseServer = "localhost"
+        ReadInfoTxt()
+        ReadProductIni()
+        Assert.True(InitProduct())
+        ConvertPCFtoNF = PCFSuite()
+        Mainform._MainForm_Load(Nothing, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Copies a data file into the install folder, points the Product tab at it and at a .mbf
+    ''' beside it, and returns the .mbf's path.
+    ''' </summary>
+    Friend Function Choose(ByVal Neutral As String) As String
+        Dim Copy As String = Path.Combine(App, Neutral)
+        File.Copy(Path.Combine(Data, Neutral), Copy, True)
+        ' The code takes Windows paths apart at "\"; MONO_IOMAP lets them work here.
+        Mainform.txtPDNeuFile.Text = Copy.Replace("/", "\")
+        Mainform.txtKPNeuFile.Text = Path.ChangeExtension(Copy, ".mbf").Replace("/", "\")
+        Return Mainform.txtKPNeuFile.Text
+    End Function
+
+    ''' <summary>
+    ''' The steps of btnTransfer_Click after the licence check; False at the first that fails.
+    ''' </summary>
+    Friend Function Transfer() As Boolean
+        Initialise()
+        For Each StepName As String In {"ValidateInput", "PCF2NFileConv", "ReadNeutralFile", "Process", "WritembfFile"}
+            If StepName = "PCF2NFileConv" And Not ConvertPCFtoNF Then Continue For
+            If Not CBool(GetType(_MainForm).GetMethod(StepName, Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Mainform, Nothing)) Then Return False
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The lines of the section Name of a .mbf (up to the next header).
+    ''' </summary>
+    Friend Function Section(ByVal Mbf As String, ByVal Name As String) As String()
+        Dim Headers As String() = {"OPTIONS", "MATERIAL", "PIPE", "LOADS", "LAYOUT", "ALLOWABLES", "SEISMIC"}
+        Return File.ReadAllLines(Mbf).SkipWhile(Function(L) L <> Name).Skip(1).TakeWhile(Function(L) Not Headers.Contains(L)).ToArray()
+    End Function
+End Module
