@@ -669,8 +669,8 @@ Public Class _ST_DataTypes
 
         UpperboundValue = Dtypes.GetUpperBound(0)
         ' All FORCE and MOMENT entries of this support are merged into one string such as
-        ' "FORCE(10,0,0);MOMENT(0,5,0);". CreateSupport keys on the text before the first "(", so
-        ' the record type is FORCE.
+        ' "FORCE(10:0:0);MOMENT(0:5:0);", the form _ST_Force reads. CreateSupport keys on the text
+        ' before the first "(", so the record type is FORCE.
         For inx = 1 To UpperboundValue
             If Dtypes(inx) = "FORCE" Then
                 'core part to create a Force support starts from here
@@ -700,8 +700,8 @@ Public Class _ST_DataTypes
                 End If
                 'core part to create a Force supports ends here
                 If ForceVx <> 0 Or ForceVy <> 0 Or ForceVz <> 0 Then
-                    suppstr = suppstr & "FORCE(" & ForceVx & "," & ForceVy & _
-                                                "," & ForceVz & ");"
+                    suppstr = suppstr & "FORCE(" & ForceVx & ":" & ForceVy & _
+                                                ":" & ForceVz & ");"
                 Else
                     AppendLogArr("CAEPIPE Data Type 'FORCE' must have Directional values. But for Comp. ID : " & _
                                   element(ElemInx).pEtype.ComId & _
@@ -735,8 +735,8 @@ Public Class _ST_DataTypes
                 End If
                 'core part to create a Moment support ends here
                 If MomRx <> 0 Or MomRy <> 0 Or MomRz <> 0 Then
-                    suppstr = suppstr & "MOMENT(" & MomRx & "," & MomRy & _
-                                                "," & MomRz & ");"
+                    suppstr = suppstr & "MOMENT(" & MomRx & ":" & MomRy & _
+                                                ":" & MomRz & ");"
                 Else
                     AppendLogArr("CAEPIPE Data Type 'MOMENT' must have Directional values. But for Comp. ID : " & _
                                   element(ElemInx).pEtype.ComId & _
