@@ -114,3 +114,41 @@ Friend Module Translation
         Return File.ReadAllLines(Mbf).SkipWhile(Function(L) L <> Name).Skip(1).TakeWhile(Function(L) Not Headers.Contains(L)).ToArray()
     End Function
 End Module
+
+''' <summary>
+''' Runs the licence server's stand-in (stubs/LicenseServer) for the tests of a class, and lets
+''' them read the requests it saw.
+''' </summary>
+Public Class LicenseServerFixture
+    Implements IDisposable
+    Private ReadOnly Server As Process
+    Private ReadOnly Seen As New Text.StringBuilder
+
+    Public Sub New()
+        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(Shipped, "LicenseServer.exe") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Server = Process.Start(Info)
+        AddHandler Server.OutputDataReceived, Sub(Sender, E)
+                                                  SyncLock Seen
+                                                      Seen.AppendLine(E.Data)
+                                                  End SyncLock
+                                              End Sub
+        Server.BeginOutputReadLine()
+        Dim Deadline As Date = Now.AddSeconds(20)
+        Do Until Requests.Contains("listening") Or Now > Deadline
+            Threading.Thread.Sleep(100)
+        Loop
+    End Sub
+
+    Public ReadOnly Property Requests As String
+        Get
+            SyncLock Seen
+                Return Seen.ToString
+            End SyncLock
+        End Get
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Server.Kill()
+        Server.WaitForExit()
+    End Sub
+End Class
