@@ -161,47 +161,49 @@ Public Class _ST_Rigid
 
         pEtype = element(i).pEtype
         ReDim CompDim(1)
+        ' The section table is in millimetres; with PROP units the lengths are inches.
+        Dim DbFactor As Double = If(PropUnitIdent = "PROP", 25.4, 1)
 
         If pEtype.OD1 > 0 Then
             OD1 = pEtype.OD1
         Else
             CompDim = DataBase.GetDimensions(pEtype.NS1)
-            OD1 = CompDim(0)
+            OD1 = CompDim(0) / DbFactor
         End If
 
         If pEtype.WallThk1 > 0 Then
             Thk1 = pEtype.WallThk1
         Else
             CompDim = DataBase.GetDimensions(pEtype.NS1)
-            Thk1 = CompDim(1)
+            Thk1 = CompDim(1) / DbFactor
         End If
 
         If pEtype.OD2 > 0 Then
             OD2 = pEtype.OD2
         Else
             CompDim = DataBase.GetDimensions(pEtype.NS2)
-            OD2 = CompDim(0)
+            OD2 = CompDim(0) / DbFactor
         End If
 
         If pEtype.WallThk2 > 0 Then
             Thk2 = pEtype.WallThk2
         Else
             CompDim = DataBase.GetDimensions(pEtype.NS2)
-            Thk2 = CompDim(1)
+            Thk2 = CompDim(1) / DbFactor
         End If
 
         If pEtype.OD3 > 0 Then
             OD3 = pEtype.OD3
         Else
             CompDim = DataBase.GetDimensions(pEtype.NS3)
-            OD3 = CompDim(0)
+            OD3 = CompDim(0) / DbFactor
         End If
 
         If pEtype.WallThk3 > 0 Then
             Thk3 = pEtype.WallThk3
         Else
             CompDim = DataBase.GetDimensions(pEtype.NS3)
-            Thk3 = CompDim(1)
+            Thk3 = CompDim(1) / DbFactor
         End If
 
 
@@ -211,14 +213,14 @@ Public Class _ST_Rigid
                 OD4 = pEtype.OD4
             Else
                 CompDim = DataBase.GetDimensions(pEtype.NS4)
-                OD4 = CompDim(0)
+                OD4 = CompDim(0) / DbFactor
             End If
 
             If pEtype.WallThk4 > 0 Then
                 Thk4 = pEtype.WallThk4
             Else
                 CompDim = DataBase.GetDimensions(pEtype.NS4)
-                Thk4 = CompDim(1)
+                Thk4 = CompDim(1) / DbFactor
             End If
 
         End If

@@ -122,6 +122,22 @@ Public Class RuleTests
                       "F4,X1000,Y500,Z0", "T5,M1,P3,X0,Y1000,Z0,CL=1", "L5,KA"}, Section(Mbf, "LAYOUT"))
     End Sub
 
+    ''' <summary>
+    ''' A 3-way valve as rigid pieces in inches: each piece carries its share by length of the
+    ''' dry weight (90 lb) and the contents of the 4 in and 1 in legs from the section table.
+    ''' </summary>
+    <Fact>
+    Public Sub ValveWeightsTakeTheSectionTableInInches()
+        Start()
+        Dim Mbf As String = Choose("english-options.n").Replace("\", "/")
+        Dialogs(Sub() Assert.True(Transfer()))
+        Dim Pieces As String() = Section(Mbf, "LAYOUT").Where(Function(R) R.Contains(",JR,")).ToArray()
+        Assert.Equal(3, Pieces.Length)
+        For Each Piece As String In Pieces
+            Assert.InRange(Double.Parse(Piece.Substring(Piece.IndexOf("WGT=") + 4), Globalization.CultureInfo.InvariantCulture), 33.5, 33.6)
+        Next
+    End Sub
+
     <Fact>
     Public Sub TheReadersReportWhatIsWrongInTheFile()
         Start()
