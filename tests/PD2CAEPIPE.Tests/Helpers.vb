@@ -148,7 +148,7 @@ Public Class LicenseServerFixture
     End Property
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Server.Kill()
+        If Not Server.HasExited Then Server.Kill()
         Server.WaitForExit()
     End Sub
 End Class
