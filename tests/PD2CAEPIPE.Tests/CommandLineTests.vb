@@ -10,23 +10,8 @@ Public Class CommandLineTests
         Me.Server = Server
     End Sub
 
-    ''' <summary>
-    ''' The shipped install folder laid out as an analysis edition: its marker files and the
-    ''' analysis stand-in under the name the launcher runs.
-    ''' </summary>
-    Private Shared Function Edition(ByVal Program As String, ByVal ParamArray Markers As String()) As String
-        Dim Folder As String = NewInstall()
-        Directory.Delete(Path.Combine(Folder, "setup"), True)
-        For Each Marker As String In Markers
-            Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Folder, Marker)))
-            File.WriteAllText(Path.Combine(Folder, Marker), "")
-        Next
-        File.Copy(Path.Combine(Shipped, "Analysis.exe"), Path.Combine(Folder, Program))
-        Return Folder
-    End Function
-
     Private Shared Function CheckStressEdition() As String
-        Return Edition("CheckStress.exe", "Setup/Functions/CsInstType.pmlfnc", "Setup/checkstress.pmlfrm")
+        Return Edition("Analysis.exe", "CheckStress.exe", "Setup/Functions/CsInstType.pmlfnc", "Setup/checkstress.pmlfrm")
     End Function
 
     ''' <summary>
@@ -73,7 +58,7 @@ Public Class CommandLineTests
 
     <Fact>
     Public Sub Caepipe3DKeepsTheNeutralFile()
-        Start(Edition("CAEPIPE3D.exe", "Setup/Functions/CsInstType.pmlfnc", "Setup/CAEPIPE3D.pmlfrm"), {"a.n", "1", "2", "10", "10", "True", "True", "True", "0/0", "AVEVA"})
+        Start(Edition("Analysis.exe", "CAEPIPE3D.exe", "Setup/Functions/CsInstType.pmlfnc", "Setup/CAEPIPE3D.pmlfrm"), {"a.n", "1", "2", "10", "10", "True", "True", "True", "0/0", "AVEVA"})
         Assert.Equal("CAEPIPE 3D+ PDMS", PrName)
         Assert.Equal({"tee-branch.mod"}, Launch("CAEPIPE3D", ""))
         Assert.Equal({"tee-branch.n", "tee-branch.mbf"}, Left())
@@ -83,7 +68,7 @@ Public Class CommandLineTests
 
     <Fact>
     Public Sub HotClashAlwaysCleansUp()
-        Start(Edition("HotClash.exe", "Setup/HotClash.pmlfrm", "Setup/Functions/HCInstType.pmlfnc"), {"x"})
+        Start(Edition("Analysis.exe", "HotClash.exe", "Setup/HotClash.pmlfrm", "Setup/Functions/HCInstType.pmlfnc"), {"x"})
         Assert.Equal(HOTCLASHPDMS, pcode)
         Assert.Equal({"tee-branch.mod"}, Launch("HotClash", "yes"))
         Assert.Equal({"tee-branch.mbf"}, Left())
@@ -105,11 +90,7 @@ Public Class CommandLineTests
             Info.EnvironmentVariables("SSTLM") = "localhost"
             Dim Before As Integer = Server.Requests.Length
             Using Program As Process = Process.Start(Info)
-                Dim Deadline As Date = Now.AddSeconds(8)
-                Do Until Server.Requests.Length > Before Or Now > Deadline
-                    Threading.Thread.Sleep(100)
-                Loop
-                Dim Seen As String = Server.Requests.Substring(Before)
+                Dim Seen As String = Server.RequestsSince(Before, Seconds:=8)
                 Assert.False(Program.HasExited)
                 Program.Kill()
                 If Arguments = "" Then

@@ -27,6 +27,21 @@ Friend Module Helpers
     End Function
 
     ''' <summary>
+    ''' A copy of the shipped install folder laid out as another edition: without the PDS markers,
+    ''' with the edition's marker files and a built stand-in program under the name the code runs.
+    ''' </summary>
+    Friend Function Edition(ByVal StandIn As String, ByVal Program As String, ByVal ParamArray Markers As String()) As String
+        Dim Folder As String = NewInstall()
+        Directory.Delete(Path.Combine(Folder, "setup"), True)
+        For Each Marker As String In Markers
+            Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Folder, Marker)))
+            File.WriteAllText(Path.Combine(Folder, Marker), "")
+        Next
+        File.Copy(Path.Combine(Shipped, StandIn), Path.Combine(Folder, Program))
+        Return Folder
+    End Function
+
+    ''' <summary>
     ''' Runs Action and returns the text of each modal dialog it opened, closing each one.
     ''' </summary>
     Friend Function Dialogs(ByVal Action As Action) As List(Of String)
@@ -133,11 +148,20 @@ Public Class LicenseServerFixture
                                                   End SyncLock
                                               End Sub
         Server.BeginOutputReadLine()
-        Dim Deadline As Date = Now.AddSeconds(20)
-        Do Until Requests.Contains("listening") Or Now > Deadline
+        RequestsSince(0, "listening")
+    End Sub
+
+    ''' <summary>
+    ''' The requests seen since the text was Before long, once they hold Wanted (or any request),
+    ''' or when Seconds have passed.
+    ''' </summary>
+    Public Function RequestsSince(ByVal Before As Integer, Optional ByVal Wanted As String = "request: ", Optional ByVal Seconds As Integer = 20) As String
+        Dim Deadline As Date = Now.AddSeconds(Seconds)
+        Do Until Requests.Substring(Before).Contains(Wanted) Or Now > Deadline
             Threading.Thread.Sleep(100)
         Loop
-    End Sub
+        Return Requests.Substring(Before)
+    End Function
 
     Public ReadOnly Property Requests As String
         Get

@@ -32,11 +32,7 @@ Public Class LicenceTests
         Info.EnvironmentVariables("SSTLM") = "localhost"
         Dim Before As Integer = Server.Requests.Length
         Using Program As Process = Process.Start(Info)
-            Dim Deadline As Date = Now.AddSeconds(30)
-            Do Until Server.Requests.Substring(Before).Contains("request: 50,SOFTWARE\PDS2KP,1002") Or Now > Deadline
-                Threading.Thread.Sleep(100)
-            Loop
-            Assert.Contains("request: 50,SOFTWARE\PDS2KP,1002", Server.Requests.Substring(Before))
+            Assert.Contains("request: 50,SOFTWARE\PDS2KP,1002", Server.RequestsSince(Before, "request: 50,"))
             ' The refusal is on the screen; nothing else is asked of the server.
             Threading.Thread.Sleep(1000)
             Assert.False(Program.HasExited)
@@ -125,10 +121,6 @@ Public Class LicenceTests
         Window.Show()
         Dim Before As Integer = Server.Requests.Length
         GetType(_MainForm).GetMethod("btnExit_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Window, {Nothing, Nothing})
-        Dim Deadline As Date = Now.AddSeconds(10)
-        Do Until Server.Requests.Substring(Before).Contains("request: 0,SOFTWARE\PDS2KP") Or Now > Deadline
-            Threading.Thread.Sleep(100)
-        Loop
-        Assert.Contains("request: 0,SOFTWARE\PDS2KP", Server.Requests.Substring(Before))
+        Assert.Contains("request: 0,SOFTWARE\PDS2KP", Server.RequestsSince(Before, "request: 0,"))
     End Sub
 End Class

@@ -2,16 +2,8 @@
 ''' J3: PCF files translated in a PCF edition, through PCF2PDN.exe's stand-in.
 ''' </summary>
 Public Class PcfTests
-    ''' <summary>
-    ''' The shipped install folder laid out as the PCF edition, with the built stand-in.
-    ''' </summary>
     Private Shared Function PcfInstall() As String
-        Dim Folder As String = NewInstall()
-        Directory.Delete(Path.Combine(Folder, "setup"), True)
-        Directory.CreateDirectory(Path.Combine(Folder, "Manuals"))
-        File.WriteAllText(Path.Combine(Folder, "Manuals", "PCF.pdf"), "")
-        File.Copy(Path.Combine(Shipped, "PCF2PDN.exe"), Path.Combine(Folder, "PCF2PDN.exe"))
-        Return Folder
+        Return Edition("PCF2PDN.exe", "PCF2PDN.exe", "Manuals/PCF.pdf")
     End Function
 
     ''' <summary>
