@@ -34,10 +34,9 @@ Public Class _File
     End Sub
 
     ''' <summary>
-    ''' The next line, or "" at the end of the file.
+    ''' The next line. Reading past the end throws, which the reader reports as an error in the file.
     ''' </summary>
     Public Function Read() As String
-        If EOF(FileNum) Then Return ""
         Return LineInput(FileNum)
     End Function
 

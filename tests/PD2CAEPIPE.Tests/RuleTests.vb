@@ -151,7 +151,8 @@ Public Class RuleTests
             ({"MNODE,5,1000,1500,0,8", "MNODE,4,1000,1500,0,8", "Node number 4 is defined twice in the Neutral file. Check the neutral file and proceed."}),
             ({"MNODE,5,1000,1500,0,8", "MNODE,100000,0,0,0,8", "Invalid Node = 100000. Node number should be <= 99999."}),
             ({"UNITS,MM,KG", "UNITS,CM,KG", "Improper Bore or Weight Units. Check the Neutral File." & vbCrLf & "Linenumber =  3. Line = UNITS,CM,KG"}),
-            ({"Exported from PDSSTR", "VENDOR, another exporter", "Not a valid PDS2CAEPIPE Neutral file"})}
+            ({"Exported from PDSSTR", "VENDOR, another exporter", "Not a valid PDS2CAEPIPE Neutral file"}),
+            ({"MLOAD,L1,,3,120,12", "MLOAD,L1,,3,120,12" & vbLf, "Check the Neutral file and Proceed."})}
             File.WriteAllText(Neutral, Good.Replace(BadCase(0), BadCase(1)))
             Dim Shown As List(Of String) = Dialogs(Sub() Assert.False(Transfer(), BadCase(1)))
             Assert.EndsWith(BadCase(2), Shown.Single())
