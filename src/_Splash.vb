@@ -6,7 +6,7 @@ Public Class _Splash
         Label2.Text = General.ProductType & " " & General.ProductVer
         Label3.Text = General.ProductVendor
 
-        ' Image.FromStream throws if splash.jpg or logo.jpg is missing from the General.App folder.
+        ' OpenRead throws if splash.jpg or logo.jpg is missing from the General.App folder.
         PictureBox2.Image = System.Drawing.Image.FromStream(System.IO.File.OpenRead(General.App & "\splash.jpg"))
         PictureBox4.Image = System.Drawing.Image.FromStream(System.IO.File.OpenRead(General.App & "\logo.jpg"))
     End Sub
