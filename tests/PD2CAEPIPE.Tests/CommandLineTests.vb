@@ -86,10 +86,8 @@ Public Class CommandLineTests
             File.Copy(Path.Combine(Shipped, Item), Path.Combine(Folder, Item))
         Next
         For Each Arguments As String In {"", Path.Combine(Folder, "tee-branch.n").Replace("/", "\") & " 2 1 10 10 True True True 0/0"}
-            Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(Folder, "PD2CAEPIPE.exe") & """ " & Arguments) With {.UseShellExecute = False}
-            Info.EnvironmentVariables("SSTLM") = "localhost"
             Dim Before As Integer = Server.Requests.Length
-            Using Program As Process = Process.Start(Info)
+            Using Program As Process = RunProgram(Folder, Arguments)
                 Dim Seen As String = Server.RequestsSince(Before, Seconds:=8)
                 Assert.False(Program.HasExited)
                 Program.Kill()

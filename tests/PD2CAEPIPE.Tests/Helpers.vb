@@ -27,6 +27,16 @@ Friend Module Helpers
     End Function
 
     ''' <summary>
+    ''' Starts the program as a user does, from the install folder Folder, with the licence server
+    ''' set to this machine.
+    ''' </summary>
+    Friend Function RunProgram(ByVal Folder As String, ByVal Arguments As String) As Process
+        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(Folder, "PD2CAEPIPE.exe") & """ " & Arguments) With {.UseShellExecute = False}
+        Info.EnvironmentVariables("SSTLM") = "localhost"
+        Return Process.Start(Info)
+    End Function
+
+    ''' <summary>
     ''' A copy of the shipped install folder laid out as another edition: without the PDS markers,
     ''' with the edition's marker files and a built stand-in program under the name the code runs.
     ''' </summary>

@@ -28,10 +28,8 @@ Public Class LicenceTests
 
     <Fact>
     Public Sub ProductKeyChecksTheLicenceOnly()
-        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(Shipped, "PD2CAEPIPE.exe") & """ productkey") With {.UseShellExecute = False}
-        Info.EnvironmentVariables("SSTLM") = "localhost"
         Dim Before As Integer = Server.Requests.Length
-        Using Program As Process = Process.Start(Info)
+        Using Program As Process = RunProgram(Shipped, "productkey")
             Assert.Contains("request: 50,SOFTWARE\PDS2KP,1002", Server.RequestsSince(Before, "request: 50,"))
             ' The refusal is on the screen; nothing else is asked of the server.
             Threading.Thread.Sleep(1000)
