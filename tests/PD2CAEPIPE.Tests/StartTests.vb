@@ -20,13 +20,15 @@ Public Class StartTests
         Assert.Equal({"Select", "B31.1", "B31.3", "EN13480"}, Mainform.cmbcode.Items.Cast(Of String).ToArray())
         Assert.Equal("PDS2CAEPIPE 1.0", Mainform.PrdctVer.Text)
         Assert.Equal("Serial No: 00001", Mainform.SrNo.Text)
-        ' The Help tab shows the help text of the resources, formatted.
+        ' The Help tab shows the help text of the resources, formatted: each item on its own line,
+        ' also when the tab index 1 is selected again.
         Mainform.Show()
-        Mainform.ChangeCtrl(1)
-        Assert.StartsWith("Options of the Product tab", Mainform.hlpbox.Text)
-        Assert.Contains("Neutral File - the plant design neutral file", Mainform.hlpbox.Text)
-        Assert.Contains("Output File Name - the model batch file (.mbf) to write", Mainform.hlpbox.Text)
-        Mainform.ChangeCtrl(0)
+        For Each Pass As Integer In {1, 2}
+            Mainform.ChangeCtrl(1)
+            Assert.Equal("Options of the Product tab", Mainform.hlpbox.Lines(0))
+            Assert.Contains("Output File Name - the model batch file (.mbf) to write; the log (.log) is written beside it.", Mainform.hlpbox.Lines)
+            Mainform.ChangeCtrl(0)
+        Next
         Mainform.Hide()
     End Sub
 
