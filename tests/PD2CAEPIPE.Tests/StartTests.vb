@@ -26,6 +26,7 @@ Public Class StartTests
         For Each Pass As Integer In {1, 2}
             Mainform.ChangeCtrl(1)
             Assert.Equal("Options of the Product tab", Mainform.hlpbox.Lines(0))
+            Assert.Contains("Neutral File - the plant design neutral file (.n) to translate; in a PCF edition one or several PCF files and their specific gravity.", Mainform.hlpbox.Lines)
             Assert.Contains("Output File Name - the model batch file (.mbf) to write; the log (.log) is written beside it.", Mainform.hlpbox.Lines)
             Mainform.ChangeCtrl(0)
         Next
