@@ -222,7 +222,7 @@ Module General
     Public KPProcess As New _Process
     Public KPDTypes As New _ST_DataTypes
     Public KPoptions As New _ST_Options
-    Public PI As Double = 3.1428571
+    Public PI As Double = Math.PI
     'Global_Licensing
     Public Install As New _Install
     Public License As New _License
@@ -800,7 +800,7 @@ Module General
                 Mainform.txtPDNeuFile.Text = arguments(0)
                 ' The output name comes from the lower-cased input path, e.g. "C:\Work\LINE1.N"
                 ' gives "c:\work\line1.mbf".
-                Mainform.txtKPNeuFile.Text = arguments(0).ToLower.Replace(".n", ".mbf")
+                Mainform.txtKPNeuFile.Text = Path.ChangeExtension(arguments(0).ToLower, ".mbf")
                 Mainform.cmbhanger.SelectedIndex = Convert.ToInt16(arguments(1)) - 1
                 Mainform.cmbVert.SelectedIndex = Convert.ToInt16(arguments(2)) - 1
                 Mainform.chkNodenumbers.Checked = True
@@ -830,13 +830,13 @@ Module General
         Dim ln As String
         Dim values() As String
         Dim cnt As Integer = 0
-        ' Each nonempty line is read as KEY=value. Keys are trimmed and case-insensitive, unknown
-        ' keys are ignored, and a later line for the same key overrides an earlier one. A line
-        ' without "=" has no values(1) and throws. cnt stays 0, so values(0) is always the key.
+        ' Each line with "=" is read as KEY=value. Keys are trimmed and case-insensitive, unknown
+        ' keys and lines without "=" are ignored, and a later line for the same key overrides an
+        ' earlier one. cnt stays 0, so values(0) is always the key.
         FileOpen(1, App & "\Config.ini", OpenMode.Input)
         While Not EOF(1)
             ln = LineInput(1)
-            If ln <> "" Then
+            If ln.Contains("=") Then
                 values = ln.Split("=")
                 Select Case values(cnt).Trim.ToUpper
                     Case "MATERIALS_DB"

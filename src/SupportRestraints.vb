@@ -51,10 +51,10 @@ Public Class _ST_Snubber
                 Direction = ",DV(" & Xcomp & "," & Ycomp & "," & Zcomp & ")"
         End Select
         ' For SNB the stiffness is the fifth field, after the three components. For every
-        ' other type it is the second field. An empty value or "R" keeps STIFF=RIGID.
+        ' other type it is the second field. An empty or missing value or "R" keeps STIFF=RIGID.
         If SuppDetails(0) = "SNB" And SuppDetails.GetUpperBound(0) > 3 Then
             If SuppDetails(4) <> "" And SuppDetails(4) <> "R" Then Stiffness = ",STIFF=" & SuppDetails(4)
-        Else
+        ElseIf SuppDetails(0) <> "SNB" Then
             If SuppDetails.GetUpperBound(0) > 0 Then
                 If SuppDetails(1) <> "" And SuppDetails(1) <> "R" Then Stiffness = ",STIFF=" & SuppDetails(1)
             End If

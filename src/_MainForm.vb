@@ -163,7 +163,7 @@ Public Class _MainForm
 
         If File.Exists(CheckStressPath) = True Then
             Me.Hide()
-            Call Shell(CheckStressPath & " " & txtKPNeuFile.Text, AppWinStyle.NormalFocus, True)
+            Call Shell("""" & CheckStressPath & """ """ & txtKPNeuFile.Text & """", AppWinStyle.NormalFocus, True)
             Me.Show()
             ' The neutral file is deleted before the KeepFiles test, so it is removed even when
             ' files are kept, except in the IscheckSTRESSPDS mode.
@@ -194,7 +194,7 @@ Public Class _MainForm
 
         If File.Exists(CAEPIPE3DPath) = True Then
             Me.Hide()
-            Call Shell(CAEPIPE3DPath & " " & txtKPNeuFile.Text, AppWinStyle.NormalFocus, True)
+            Call Shell("""" & CAEPIPE3DPath & """ """ & txtKPNeuFile.Text & """", AppWinStyle.NormalFocus, True)
             Me.Show()
 
             If LCase(General.KeepFiles) = "yes" Then
@@ -223,7 +223,7 @@ Public Class _MainForm
         CAEPIPERepFilepath = Replace(LCase(txtKPNeuFile.Text), ".mbf", ".res")
 
         If File.Exists(HotClashPath) = True Then
-            Call Shell(HotClashPath & " " & txtKPNeuFile.Text, AppWinStyle.NormalFocus, True)
+            Call Shell("""" & HotClashPath & """ """ & txtKPNeuFile.Text & """", AppWinStyle.NormalFocus, True)
             Kill(txtPDNeuFile.Text)
             If File.Exists(CAEPIPEMdlFilepath) = True Then
                 Kill(CAEPIPEMdlFilepath)
@@ -288,9 +288,9 @@ Public Class _MainForm
                 Return False
             End If
 
-            Execute = App & "\PCF2PDN.exe "
+            Execute = """" & App & "\PCF2PDN.exe"" "
             'get short filename
-            FullPath = PCFFile.FileName & " " & GetShortPath(TmpFilename) & " " & SpGravity
+            FullPath = """" & PCFFile.FileName & """ """ & GetShortPath(TmpFilename) & """ " & SpGravity
             'run the filters
             Call Shell(Execute & FullPath, AppWinStyle.NormalFocus, True)
             ' Shell waited for PCF2PDN to exit, so the list file is no longer needed here.
@@ -304,8 +304,8 @@ Public Class _MainForm
                 txtPDNeuFile.Text = TmpFilename
             End If
         Catch ex As Exception
-            ' File.Delete does not throw when the list file was never created.
-            File.Delete(PCFFile.FileName)
+            ShowError(ex.Message)
+            If File.Exists(PCFFile.FileName) Then File.Delete(PCFFile.FileName)
             Return False
         End Try
 
@@ -457,8 +457,9 @@ Public Class _MainForm
             ShowWarning("Plant Design Neutral File does not exist.")
             Return False
         End If
-        ' Only the folder must exist. The .mbf itself is created by WritembfFile.
-        If Not Directory.Exists(txtKPNeuFile.Text.Substring(0, txtKPNeuFile.Text.LastIndexOf("\"))) Then
+        ' Only the folder must exist. The .mbf itself is created by WritembfFile. A name without a
+        ' folder names none.
+        If Not Directory.Exists(txtKPNeuFile.Text.Substring(0, Math.Max(txtKPNeuFile.Text.LastIndexOf("\"), 0))) Then
             ShowWarning("CAEPIPE Model Batch File does not exist.")
             Return False
         End If
@@ -505,8 +506,8 @@ Public Class _MainForm
                 ShowWarning("Invalid Entry. Node Increment should be a Numeric value.")
                 Return False
             End If
-            StartNode = Convert.ToInt32(txtStart.Text())
-            NodeIncrement = Convert.ToInt32(txtIncrement.Text)
+            StartNode = CType(txtStart.Text(), Integer)
+            NodeIncrement = CType(txtIncrement.Text, Integer)
             ' Only an upper bound is checked.
             If StartNode > 99999 Then
                 ShowWarning("Invalid Entry. Staring Node number should be < 99999.")
@@ -603,7 +604,7 @@ Public Class _MainForm
     Private Sub txtKPNeuFile_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtKPNeuFile.Leave
         If ConvertPCFtoNF = True Then
             If PdNFilePath.FileNames.Length = 1 And txtKPNeuFile.Text = "" Then
-                txtKPNeuFile.Text = txtPDNeuFile.Text.ToLower.Replace(".n", ".mbf").Replace(".pcf", ".mbf")
+                txtKPNeuFile.Text = Path.ChangeExtension(txtPDNeuFile.Text.ToLower, ".mbf")
             End If
         Else
             If txtKPNeuFile.Text.ToLower.IndexOf(".mbf") = -1 And txtKPNeuFile.Text <> "" Then
@@ -627,7 +628,7 @@ Public Class _MainForm
             If ConvertPCFtoNF Then
                 txtKPNeuFile.Text = cmbPCFFpath.Text.Replace(".pcf", ".mbf").Replace(".PCF", ".mbf")
             Else
-                txtKPNeuFile.Text = txtPDNeuFile.Text.Replace(".n", ".mbf").Replace(".N", ".mbf")
+                txtKPNeuFile.Text = Path.ChangeExtension(txtPDNeuFile.Text, ".mbf")
             End If
         End If
 
@@ -710,7 +711,7 @@ Public Class _MainForm
             DefaultCode = AllKPCodes(Index)
             Return True
         Else
-            ShowError("Piping Code '" & pipingCodeArr(2) & "(" & pipingCodeArr(3) & ")' is not available. Select Piping Code and Proceed.")
+            ShowError("Piping Code '" & pipingCodeArr(2) & If(pipingCodeArr.GetUpperBound(0) >= 3, "(" & pipingCodeArr(3) & ")", "") & "' is not available. Select Piping Code and Proceed.")
             cmbcode.Enabled = True
             Return False
         End If
@@ -854,9 +855,9 @@ Public Class _MainForm
                         If str1 = "" Then
                             hlpbox.AppendText(Chr(13) + Chr(10) + Chr(13) + Chr(10)) 'retain two blank lines
                         Else
-                            str2 = str1.Split("-")
+                            str2 = str1.Split(New Char() {"-"c}, 2)
                             Call printbold(str2(0), 9.5)
-                            Call printregular("-" + str2(1))
+                            If str2.Length > 1 Then Call printregular("-" + str2(1))
 
                         End If
 
@@ -956,7 +957,7 @@ Public Class _MainForm
             ' Unlike txtKPNeuFileFill, this overwrites any output name already entered.
             txtKPNeuFile.Text = cmbPCFFpath.Text.Replace(".pcf", ".mbf").Replace(".PCF", ".mbf")
         Else
-            txtKPNeuFile.Text = txtPDNeuFile.Text.Replace(".n", ".mbf").Replace(".N", ".mbf")
+            txtKPNeuFile.Text = Path.ChangeExtension(txtPDNeuFile.Text, ".mbf")
         End If
     End Sub
 

@@ -162,6 +162,7 @@ Public Class _Process
         KPElem(numelt).Etype = "RB"
         KPElem(numelt).pEtype = New _ST_Rigid
         If Not KPElem(numelt).pEtype.assign(i) Then Return False
+        KPElem(numelt).BrElem = BrElem
         KPElem(numelt).PDBran = element(i).pEtype.BrName
         Return True
     End Function

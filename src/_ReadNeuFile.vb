@@ -9,6 +9,8 @@ Public Class _ReadNeuFile
 
             Do While Not EOF(Findex)
                 ReadLine()
+                ' Only short lines were left at the end of the file.
+                If LineBuf.Length <= 1 Then Exit Do
 
                 ' Dispatch is on the current section, not on the line's own identifier, so
                 ' continuation lines with an unrecognized identifier go to the same element or
@@ -110,7 +112,7 @@ Public Class _ReadNeuFile
             ' Skipped short lines are still counted, so error messages give the physical line
             ' number in the file.
             Linenumber += 1
-        Loop While Not LineBuf.Length > 1
+        Loop While Not LineBuf.Length > 1 And Not EOF(Findex)
         'Check for Basic Data First
 
         Dim Array As String() = LineBuf.Split(",")

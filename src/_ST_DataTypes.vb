@@ -288,10 +288,10 @@ Public Class _ST_DataTypes
                         Exit Sub
                     End If
                 End If
+                ' Each axis starts rigid, so a stiffness read on one axis is not carried to the next.
+                SkewRest = "RIGID"
                 If DtInfo(0) <> "" And DtInfo(0) <> "1E12" _
                     And DtInfo(0) <> "R" And DtInfo(0) <> "RIGID" Then
-                    ' SkewRest is not reset per axis, so a non-rigid stiffness read on one axis is
-                    ' also used for later axes that are rigid.
                     SkewRest = DtInfo(0)
                 End If
                 Select Case inx
@@ -530,13 +530,13 @@ Public Class _ST_DataTypes
         ' The first detail field picks the record kind; anything other than CONSTSUPPORT or ROD is
         ' sent as HANGER(...).
         If HangerParam(0) = "CONSTSUPPORT" Then
-            SuppStr = "CONSTSUPPORT(" & DtypesInfo(i) & ")"
+            SuppStr = "CONSTSUPPORT(" & DtypesInfo(i).TrimEnd(")") & ")"
             CreateSupport(ElemInx, SuppStr)
         ElseIf HangerParam(0) = "ROD" Then
-            SuppStr = "ROD(" & DtypesInfo(i) & ")"
+            SuppStr = "ROD(" & DtypesInfo(i).TrimEnd(")") & ")"
             CreateSupport(ElemInx, SuppStr)
         Else
-            SuppStr = Dtypes(i) & "(" & DtypesInfo(i) & ")"
+            SuppStr = Dtypes(i) & "(" & DtypesInfo(i).TrimEnd(")") & ")"
             CreateSupport(ElemInx, SuppStr)
         End If
         Dtypes(i) = ""
@@ -673,6 +673,7 @@ Public Class _ST_DataTypes
         ' before the first "(", so the record type is FORCE.
         For inx = 1 To UpperboundValue
             If Dtypes(inx) = "FORCE" Then
+                ForceVx = 0 : ForceVy = 0 : ForceVz = 0
                 'core part to create a Force support starts from here
                 If DtypesInfo(inx).TrimEnd(")") <> "" Then
                     dataarray = DtypesInfo(inx).TrimEnd(")").Split(":")
@@ -710,6 +711,7 @@ Public Class _ST_DataTypes
             End If
             'function is modified to handle moment supports here
             If Dtypes(inx) = "MOMENT" Then
+                MomRx = 0 : MomRy = 0 : MomRz = 0
                 'core part to create a Moment support starts from here
                 If DtypesInfo(inx).TrimEnd(")") <> "" Then
                     dataarray = DtypesInfo(inx).TrimEnd(")").Split(":")

@@ -15,8 +15,9 @@ Public Class _ST_Load
             T1 = CType(Loads(i).T1, Double)
             P1 = CType(Loads(i).P1, Double)
         End If
-        ' Zero or anything below -32000 counts as no temperature and falls back to DefaultTemp.
-        If T1 = 0 Or T1 < -32000 Then
+        ' Zero or anything below NegativeTemp counts as no temperature and falls back to
+        ' DefaultTemp, as in GetLoadName.
+        If T1 = 0 Or T1 < NegativeTemp Then
             T1 = CType(DefaultTemp, Double)
         End If
         Specific_Gravity = CType(Loads(i).Specific_Gravity, Double)

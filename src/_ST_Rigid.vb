@@ -100,9 +100,10 @@ Public Class _ST_Rigid
         Dim RunLength1, RunLength2, RunLength3, RunLength4 As Double
 
         ' Length and mass scale factors depend on the global load and node unit modes. Node
-        ' coordinates are multiplied or divided by 25.4 only when the two modes differ.
+        ' coordinates are multiplied or divided by 25.4 only when the two modes differ. Times the
+        ' 1000 below, MassUnit is water's 1E-6 kg/mm3 or 0.0361 lb/in3.
         If LoadUnitIdent = "MLOAD" Then
-            MassUnit = 1.0E-10
+            MassUnit = 1.0E-9
             If NodeUnitIdent = "NODE" Then
                 Unit = 25.4
             Else
@@ -117,24 +118,24 @@ Public Class _ST_Rigid
             End If
         End If
 
-        ' Each leg is PI/4 times (OD minus thickness) squared, times its length. For 3W,
+        ' Each leg is PI/4 times the bore (OD minus two walls) squared, times its length. For 3W,
         ' RunLength4 stays 0.
         Select Case element(i).Etype
             Case "3W"
-                RunLength1 = PI / 4 * (Decode_Dimension(OD1 - Thk1)) ^ 2 * _
+                RunLength1 = PI / 4 * (Decode_Dimension(OD1 - 2 * Thk1)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id1, element(i).pEtype.Conn_Id4) * Unit * Sp_Grav * 1000 * MassUnit
-                RunLength2 = PI / 4 * (Decode_Dimension(OD2 - Thk2)) ^ 2 * _
+                RunLength2 = PI / 4 * (Decode_Dimension(OD2 - 2 * Thk2)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id4, element(i).pEtype.Conn_Id2) * Unit * Sp_Grav * 1000 * MassUnit
-                RunLength3 = PI / 4 * (Decode_Dimension(OD3 - Thk3)) ^ 2 * _
+                RunLength3 = PI / 4 * (Decode_Dimension(OD3 - 2 * Thk3)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id4, element(i).pEtype.Conn_Id3) * Unit * Sp_Grav * 1000 * MassUnit
             Case "4W"
-                RunLength1 = PI / 4 * (Decode_Dimension(OD1 - Thk1)) ^ 2 * _
+                RunLength1 = PI / 4 * (Decode_Dimension(OD1 - 2 * Thk1)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id1, element(i).pEtype.Conn_Id5) * Unit * Sp_Grav * 1000 * MassUnit
-                RunLength2 = PI / 4 * (Decode_Dimension(OD2 - Thk2)) ^ 2 * _
+                RunLength2 = PI / 4 * (Decode_Dimension(OD2 - 2 * Thk2)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id5, element(i).pEtype.Conn_Id2) * Unit * Sp_Grav * 1000 * MassUnit
-                RunLength3 = PI / 4 * (Decode_Dimension(OD3 - Thk3)) ^ 2 * _
+                RunLength3 = PI / 4 * (Decode_Dimension(OD3 - 2 * Thk3)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id5, element(i).pEtype.Conn_Id3) * Unit * Sp_Grav * 1000 * MassUnit
-                RunLength4 = PI / 4 * (Decode_Dimension(OD4 - Thk4)) ^ 2 * _
+                RunLength4 = PI / 4 * (Decode_Dimension(OD4 - 2 * Thk4)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id5, element(i).pEtype.Conn_Id4) * Unit * Sp_Grav * 1000 * MassUnit
         End Select
 

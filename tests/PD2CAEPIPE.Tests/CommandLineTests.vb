@@ -66,9 +66,12 @@ Public Class CommandLineTests
         Assert.Equal({"tee-branch.n", "tee-branch.mbf", "tee-branch.mod", "tee-branch.res"}, Left())
     End Sub
 
+    ''' <summary>
+    ''' The install folder, and so the .mbf, has a space in its path.
+    ''' </summary>
     <Fact>
     Public Sub HotClashAlwaysCleansUp()
-        Start(Edition("Analysis.exe", "HotClash.exe", "Setup/HotClash.pmlfrm", "Setup/Functions/HCInstType.pmlfnc"), {"x"})
+        Start(Spaced(Edition("Analysis.exe", "HotClash.exe", "Setup/HotClash.pmlfrm", "Setup/Functions/HCInstType.pmlfnc")), {"x"})
         Assert.Equal(HOTCLASHPDMS, pcode)
         Assert.Equal({"tee-branch.mod"}, Launch("HotClash", "yes"))
         Assert.Equal({"tee-branch.mbf"}, Left())

@@ -52,6 +52,14 @@ Friend Module Helpers
     End Function
 
     ''' <summary>
+    ''' The folder moved to a path with a space in it.
+    ''' </summary>
+    Friend Function Spaced(ByVal Folder As String) As String
+        Directory.Move(Folder, Folder & " x")
+        Return Folder & " x"
+    End Function
+
+    ''' <summary>
     ''' Runs Action and returns the text of each modal dialog it opened, closing each one.
     ''' </summary>
     Friend Function Dialogs(ByVal Action As Action) As List(Of String)

@@ -2,8 +2,11 @@
 ''' J3: PCF files translated in a PCF edition, through PCF2PDN.exe's stand-in.
 ''' </summary>
 Public Class PcfTests
+    ''' <summary>
+    ''' A PCF edition in a folder with a space in its path.
+    ''' </summary>
     Private Shared Function PcfInstall() As String
-        Return Edition("PCF2PDN.exe", "PCF2PDN.exe", "Manuals/PCF.pdf")
+        Return Spaced(Edition("PCF2PDN.exe", "PCF2PDN.exe", "Manuals/PCF.pdf"))
     End Function
 
     ''' <summary>

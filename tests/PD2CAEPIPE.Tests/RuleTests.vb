@@ -21,6 +21,8 @@ Public Class RuleTests
         Mainform.txtPDNeuFile.Text = Neutral
         Mainform.txtKPNeuFile.Text = App.Replace("/", "\") & "\none\a.mbf"
         Assert.Equal("CAEPIPE Model Batch File does not exist.", Validate())
+        Mainform.txtKPNeuFile.Text = "a.mbf"
+        Assert.Equal("CAEPIPE Model Batch File does not exist.", Validate())
         Mainform.txtKPNeuFile.Text = Mbf.Replace(".mbf", "")
         Mainform.MinAncNode.Text = "x"
         Assert.Equal("Invalid Entry. Min. Anchor Node number should be a Numeric value.", Validate())
@@ -70,6 +72,9 @@ Public Class RuleTests
         Assert.Equal({"Piping Code 'B31.9(2004)' is not available. Select Piping Code and Proceed."},
                      Dialogs(Sub() Assert.False(Mainform.SelectPipingCode())))
         Assert.True(Mainform.cmbcode.Enabled)
+        pipingCodeArr = {"CODE", "1", "B31.9"}
+        Assert.Equal({"Piping Code 'B31.9' is not available. Select Piping Code and Proceed."},
+                     Dialogs(Sub() Assert.False(Mainform.SelectPipingCode())))
         ModifiedCode = True
         Assert.Equal({"Select Piping Code and Proceed."}, Dialogs(Sub() Assert.False(Mainform.SelectPipingCode())))
         Mainform.cmbcode.SelectedIndex = 3
@@ -106,6 +111,14 @@ Public Class RuleTests
         Assert.Equal(2, KPProcess.GetLoadName(2))
         Assert.Equal(2, TotalLoads)
         Assert.Equal(DefaultTemp, KPLoads(2).T1)
+        ' An operating temperature below NegativeTemp is written as DefaultTemp, and a load with
+        ' the same values shares it.
+        ReDim Preserve Loads(4)
+        Loads(3) = New _Loads With {.T1 = -500, .P1 = 20, .T3 = 100, .P3 = 12}
+        Loads(4) = New _Loads With {.T1 = -500, .P1 = 20, .T3 = 100, .P3 = 12}
+        Assert.Equal(3, KPProcess.GetLoadName(3))
+        Assert.Equal(DefaultTemp, KPLoads(3).T1)
+        Assert.Equal(3, KPProcess.GetLoadName(4))
     End Sub
 
     ''' <summary>
@@ -134,7 +147,25 @@ Public Class RuleTests
         Dim Pieces As String() = Section(Mbf, "LAYOUT").Where(Function(R) R.Contains(",JR,")).ToArray()
         Assert.Equal(3, Pieces.Length)
         For Each Piece As String In Pieces
-            Assert.InRange(Double.Parse(Piece.Substring(Piece.IndexOf("WGT=") + 4), Globalization.CultureInfo.InvariantCulture), 33.5, 33.6)
+            Assert.InRange(Double.Parse(Piece.Substring(Piece.IndexOf("WGT=") + 4), Globalization.CultureInfo.InvariantCulture), 33.16, 33.18)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Each data type of a support keeps its own values: a rigid RY after RX(5000), a snubber
+    ''' given only its direction, and a second FORCE.
+    ''' </summary>
+    <Fact>
+    Public Sub EachDataTypeOfASupportKeepsItsOwnValues()
+        Start()
+        Dim Mbf As String = Choose("english-options.n").Replace("\", "/")
+        Dim Neutral As String = Mainform.txtPDNeuFile.Text.Replace("\", "/")
+        File.WriteAllText(Neutral, File.ReadAllText(Neutral).Replace("RX(5000),5", "RX(5000);RY;SNB(1:0:0),5").Replace("FORCE(100:0:-50);MOMENT(0:10:0)", "FORCE(100);FORCE(::-50)"))
+        Mainform.RadioButton2.Checked = True
+        Assert.Empty(Dialogs(Sub() Assert.True(Transfer())))
+        Dim Layout As String() = Section(Mbf, "LAYOUT")
+        For Each Record As String In {"L5,CKR=5000,DV(1,0,0)", "L5,CKR=RIGID,DV(0,1,0)", "L5,CSNUBBER,STIFF=RIGID,DV(1,0,0)", "L10,CFOR(0,0,-50)"}
+            Assert.Contains(Record, Layout)
         Next
     End Sub
 
@@ -151,12 +182,15 @@ Public Class RuleTests
             ({"MNODE,5,1000,1500,0,8", "MNODE,4,1000,1500,0,8", "Node number 4 is defined twice in the Neutral file. Check the neutral file and proceed."}),
             ({"MNODE,5,1000,1500,0,8", "MNODE,100000,0,0,0,8", "Invalid Node = 100000. Node number should be <= 99999."}),
             ({"UNITS,MM,KG", "UNITS,CM,KG", "Improper Bore or Weight Units. Check the Neutral File." & vbCrLf & "Linenumber =  3. Line = UNITS,CM,KG"}),
-            ({"Exported from PDSSTR", "VENDOR, another exporter", "Not a valid PDS2CAEPIPE Neutral file"}),
-            ({"MLOAD,L1,,3,120,12", "MLOAD,L1,,3,120,12" & vbLf, "Check the Neutral file and Proceed."})}
+            ({"Exported from PDSSTR", "VENDOR, another exporter", "Not a valid PDS2CAEPIPE Neutral file"})}
             File.WriteAllText(Neutral, Good.Replace(BadCase(0), BadCase(1)))
             Dim Shown As List(Of String) = Dialogs(Sub() Assert.False(Transfer(), BadCase(1)))
             Assert.EndsWith(BadCase(2), Shown.Single())
         Next
+        ' Blank or one-character lines at the end are skipped like those in between.
+        File.WriteAllText(Neutral, Good & vbLf & "x" & vbLf & vbLf)
+        Assert.Empty(Dialogs(Sub() Assert.True(Transfer())))
+        File.Delete(Mbf.Replace("\", "/"))
         File.WriteAllLines(Neutral, Good.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(L) Not L.StartsWith("MLOAD")))
         Assert.Equal({"Wrong Plant Design Neutral File. No Load available to Read..."}, Dialogs(Sub() Assert.False(Transfer())))
         File.WriteAllText(Neutral, "")

@@ -22,7 +22,7 @@ Public Class TranslateTests
                                       "L55,CLS(-5,5),AXIAL,STIFF=RIGID", "L60,CLS(0,NONE),DV(0,0,1),STIFF=RIGID", "T75,RD,M2,P3,X0,Y200,Z0,CL=2,OD1=114.3,THK1=6.02,OD2=88.9,THK2=5.49",
                                       "T95,JR,M2,P4,X0,Y200,Z0,CL=2,WGT=40", "T100,JE,M2,P4,X0,Y200,Z0,CL=2,ES(RIGID,RIGID,RIGID), WGT=25", "L100,CVS=1,HTYP=16,MLV=25",
                                       "L110,KA,CDIS(5,0,-2)", "F45,X2000,Y500,Z0", "L45,KT", "T46,M1,P2,X0,Y0,Z271,CL=1", "L47,KA", "L63,KA", "L64,KA",
-                                      "T76,JR,M2,P4,X0,Y0,Z-150,CL=2,WGT=20.081995901489", "L81,KA", "L82,KA", "F105,X2000,Y4000,Z0", "L105,KW", "L107,KA"}
+                                      "T76,JR,M2,P4,X0,Y0,Z-150,CL=2,WGT=20.7152848525369", "L81,KA", "L82,KA", "F105,X2000,Y4000,Z0", "L105,KW", "L107,KA"}
             Assert.Contains(Record, Layout)
         Next
         Assert.Equal(2, Layout.Count(Function(R) R = "F65,X2000,Y2150,Z0"))
