@@ -153,7 +153,7 @@ Public Class RuleTests
 
     ''' <summary>
     ''' Each data type of a support keeps its own values: a rigid RY after RX(5000), a snubber
-    ''' given only its direction, and a second FORCE.
+    ''' given only its direction, and a second FORCE that gives only its Z value.
     ''' </summary>
     <Fact>
     Public Sub EachDataTypeOfASupportKeepsItsOwnValues()

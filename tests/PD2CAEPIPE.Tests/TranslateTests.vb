@@ -16,6 +16,8 @@ Public Class TranslateTests
         Assert.Equal({"1,168.3,7.11,0,0,0.001,0,,,", "2,60.3,3.91,0,0,0.001,0,,,", "3,114.3,6.02,0,0,0.001,0,,,", "4,88.9,5.49,0,0,0.001,0,,,", "5,33.4,3.38,0,0,0.001,0,,,"}, Section(Mbf, "PIPE"))
         Assert.Equal({"1,200,14.7,1", "2,80,7.84,1"}, Section(Mbf, "LOADS"))
         Dim Layout As String() = Section(Mbf, "LAYOUT")
+        ' T76 is a quarter of the 4-way valve's 80 kg and the water in its four 150 mm legs of
+        ' 77.92 mm bore (0.715 kg each).
         For Each Record As String In {"H,CHSG=1,HPRES=20", "F10,X0,Y0,Z0", "L10,KA", "T20,M1,P1,X1000,Y0,Z0,CL=1", "L20,CG,MU=0.3,STIFF=RIGID",
                                       "L25,CFLANGE=WN,WGT=12", "T28,JV,M1,P1,X400,Y0,Z0,CL=1,VWGT=120,AWGT=15", "L28,CFIXD(0,0,1)",
                                       "T35,KI,B229,M1,P1,X229,Y0,Z0,CL=1", "T55,RD,M1,P1,X0,Y229,Z0,CL=1,OD1=168.3,THK1=7.11,OD2=114.3,THK2=6.02",
