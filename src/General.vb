@@ -591,13 +591,10 @@ Module General
     End Sub
 
     Public Function GetCommandLineArgs() As String()
-        Dim dlm As String = " "
-        Dim arguments As String = Command()
         ' Splits on every single space. An empty command line yields one empty element, so
         ' arguments(0) can always be read. A quoted path containing spaces becomes several tokens,
         ' and doubled spaces produce empty entries.
-        Dim cmdline() As String = arguments.Split(dlm.ToCharArray)
-        Return cmdline
+        Return Command().Split(" "c)
     End Function
 
     Public Function ProcessFile()
@@ -829,21 +826,20 @@ Module General
     Public Sub MdbPath()
         Dim ln As String
         Dim values() As String
-        Dim cnt As Integer = 0
         ' Each line with "=" is read as KEY=value. Keys are trimmed and case-insensitive, unknown
         ' keys and lines without "=" are ignored, and a later line for the same key overrides an
-        ' earlier one. cnt stays 0, so values(0) is always the key.
+        ' earlier one.
         FileOpen(1, App & "\Config.ini", OpenMode.Input)
         While Not EOF(1)
             ln = LineInput(1)
             If ln.Contains("=") Then
                 values = ln.Split("=")
-                Select Case values(cnt).Trim.ToUpper
+                Select Case values(0).Trim.ToUpper
                     Case "MATERIALS_DB"
-                        If values(cnt + 1).Trim = "" Then
+                        If values(1).Trim = "" Then
                             DataBase.MaterialPath = App & "\Materials"
                         Else
-                            DataBase.MaterialPath = values(cnt + 1).Trim
+                            DataBase.MaterialPath = values(1).Trim
                         End If
                         ' A path that does not exist falls back to the default under App rather
                         ' than failing.
@@ -851,33 +847,32 @@ Module General
                             DataBase.MaterialPath = App & "\Materials"
                         End If
                     Case "CODE_DB"
-                        If values(cnt + 1).Trim = "" Then
+                        If values(1).Trim = "" Then
                             DataBase.SecPropPath = App
                         Else
-                            DataBase.SecPropPath = values(cnt + 1).Trim
+                            DataBase.SecPropPath = values(1).Trim
                         End If
                         If Not Directory.Exists(DataBase.SecPropPath) Then
                             DataBase.SecPropPath = App
                         End If
                     Case "SUPPORT_DB"
-                        If values(cnt + 1).Trim = "" Then
+                        If values(1).Trim = "" Then
                             DataBase.SupportPath = App
                         Else
-                            DataBase.SupportPath = values(cnt + 1).Trim
+                            DataBase.SupportPath = values(1).Trim
                         End If
                         If Not Directory.Exists(DataBase.SupportPath) Then
                             DataBase.SupportPath = App
                         End If
                     Case "MINANCHORNODE"
-                        If values(cnt + 1).Trim = "" Then
+                        If values(1).Trim = "" Then
                             If PCFSuite() Or CADMATICSuite() Or PDMSSuite() Then
-                                ' CHECK_CONNECTION is used here only for its value, 10.
-                                Mainform.MinAncNode.Text = CHECK_CONNECTION
+                                Mainform.MinAncNode.Text = 10
                             Else
                                 Mainform.MinAncNode.Text = 901
                             End If
                         Else
-                            Mainform.MinAncNode.Text = values(cnt + 1).Trim
+                            Mainform.MinAncNode.Text = values(1).Trim
                         End If
                 End Select
             End If

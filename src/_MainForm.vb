@@ -82,7 +82,7 @@ Public Class _MainForm
             Exit Sub
         End If
 
-        'Translate Neutral file and Fill Kepware Data Type arrays.
+        'Translate Neutral file and Fill CAEPIPE Data Type arrays.
         If Process() = False Then
             ProgressBar.Value = 1
             Exit Sub
@@ -94,10 +94,10 @@ Public Class _MainForm
             Exit Sub
         End If
 
-        ' Suppressed mode shows no log or message. pcode 3151 and 3152 go to HotClash; otherwise
+        ' Suppressed mode shows no log or message. The HOTclash editions go to HotClash; otherwise
         ' the tool is picked by the CAEPIPE3D flag.
         If SupressUI = True Then
-            If pcode = 3151 Or pcode = 3152 Then
+            If pcode = HOTCLASHPDMS Or pcode = HOTCLASHCADMATIC Then
                 HotClash()
             Else
                 If IsCaepipe3D() Then
@@ -373,7 +373,7 @@ Public Class _MainForm
             Return False
         End If
 
-        result = KPProcess.ProcessElement()  'performs neutral file to kepware conversion
+        result = KPProcess.ProcessElement()  'performs neutral file to CAEPIPE conversion
 
         If result = False Then
             WriteKPFile.WriteLogFile()
@@ -688,7 +688,7 @@ Public Class _MainForm
             End If
             ' Item 0 is "Select" and items from 1 follow AllPDCodes from index 1. The combo index
             ' therefore maps straight into the parallel AllKPCodes.
-            DefaultCode = (AllKPCodes(cmbcode.SelectedIndex))
+            DefaultCode = AllKPCodes(cmbcode.SelectedIndex)
         End If
         Return True
     End Function
@@ -736,8 +736,8 @@ Public Class _MainForm
     Public Function GetShortPath(ByVal SourcePath As String) As String
         Dim fs As Scripting.FileSystemObject
         Dim f, p As Object
-        Dim s, Strg As String
-        Dim FPath As String, ret As String
+        Dim Strg As String
+        Dim FPath As String
         fs = New Scripting.FileSystemObject
         f = fs.GetFile(SourcePath)
         Strg = f.shortname
@@ -745,25 +745,16 @@ Public Class _MainForm
         ' "C:\My Jobs\a.n" has LastIndexOf 10, giving "C:\My Jobs".
         FPath = Mid(SourcePath, 1, SourcePath.LastIndexOf("\"))
         p = fs.GetFolder(FPath)
-        s = p.shortpath
-        ret = s & "\" & Strg
-        Return ret
+        Return p.shortpath & "\" & Strg
 
     End Function
     ''' <summary>
-    ''' Despite its name, returns only the lowercased base name, e.g. "C:\Jobs\Line1.mbf" gives
-    ''' "line1".
+    ''' The lowercased base name, e.g. "C:\Jobs\Line1.mbf" gives "line1".
     ''' </summary>
-    Public Function GetFullPath(ByVal SourcePath As String) As String
+    Public Function GetBaseName(ByVal SourcePath As String) As String
         Dim fs As Scripting.FileSystemObject
-        Dim fg, f As Object
-        Dim SourceFile, longname, Path As String
-
         fs = New Scripting.FileSystemObject
-        f = fs.GetBaseName(SourcePath)
-        Dim strg As String
-        strg = f
-        Return strg.ToLower
+        Return fs.GetBaseName(SourcePath).ToLower
     End Function
 
     Public Sub _MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -853,7 +844,7 @@ Public Class _MainForm
                         Call printbold(str1, 11)
                     Else
                         If str1 = "" Then
-                            hlpbox.AppendText(Chr(13) + Chr(10) + Chr(13) + Chr(10)) 'retain two blank lines
+                            hlpbox.AppendText(vbCrLf & vbCrLf) 'retain two blank lines
                         Else
                             str2 = str1.Split(New Char() {"-"c}, 2)
                             Call printbold(str2(0), 9.5)
