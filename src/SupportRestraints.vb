@@ -17,9 +17,9 @@ Public Class _ST_Snubber
         Dim SuppDetails() As String
         Dim SnubArr As String
         'Convert SuppType to uppercase
-        Datarr = SuppType.ToUpper.TrimEnd(CChar(")")).Split(CChar("("))
+        Datarr = SuppType.ToUpper.TrimEnd(")"c).Split("("c)
         'Take SuppType in datarr(1) and split it into directional and # spring rate
-        SuppDetails = Datarr(1).Split(CChar(":"))
+        SuppDetails = Datarr(1).Split(":"c)
         'assign 'SuppDetails(0) to Snubarr
         SnubArr = SuppDetails(0)
         ' A type not listed here leaves Direction empty, so only ",SNUBBER" and the stiffness
@@ -90,7 +90,7 @@ Public Class _ST_UserSIF
         NodeNum = DTNode
         Dim Datarr() As String
         'Take SuppType in datarr & Split SuppType as per the required format
-        Datarr = SuppType.TrimEnd(CChar(")")).Split(CChar("("))
+        Datarr = SuppType.TrimEnd(")"c).Split("("c)
         ' Unlike the snubber, this text is not uppercased. Without a "(" Value stays unset and
         ' WriteStr is empty.
         If Datarr.GetUpperBound(0) > 0 Then
@@ -122,10 +122,10 @@ Public Class _ST_User_Hanger
         Dim Datarr() As String
         Dim SuppDetails() As String
         'Split the Hanger args in datarr
-        Datarr = SuppType.TrimEnd(CChar(")")).Split(CChar("("))
+        Datarr = SuppType.TrimEnd(")"c).Split("("c)
         If Datarr.GetUpperBound(0) > 0 Then
             'Take SuppType in SuppDetails & Split SuppType as per the required format
-            SuppDetails = Datarr(1).Split(CChar(":"))
+            SuppDetails = Datarr(1).Split(":"c)
             AssignSuppDetails(SuppDetails)
         End If
         ' For example, "H(R::1500)" keeps one rigid hanger and gives

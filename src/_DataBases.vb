@@ -28,14 +28,12 @@ Public Class _DataBases
         Try
             MaterialConnect.Open() : SupportConnect.Open() : SecPropConnect.Open()
         Catch ex As System.Exception
-            ' Returning Nothing from a Boolean function yields False.
-            ShowError(ex.Message) : Return Nothing
+            ShowError(ex.Message) : Return False
         End Try
         Return True
     End Function
     Public Sub ShowCodes()
-        Dim i As Byte = Nothing
-        Dim Conn As Boolean
+        Dim i As Byte
         Dim CDB As String
         CDB = SecPropPath + "\" + "Codedb.mdb"
 
@@ -46,7 +44,7 @@ Public Class _DataBases
 
         Mycmd.Connection = SecPropConnect : Mycmd.CommandText = "Select PdCode,KPCode from Code"
         Try
-            SecPropConnect.Open() : Conn = True
+            SecPropConnect.Open()
             Myreader = Mycmd.ExecuteReader()
             While Myreader.Read()
                 ' Both arrays grow by one per row and stay parallel, so index i pairs a PD code
@@ -72,7 +70,6 @@ Public Class _DataBases
     ''' column, and if several rows match the last one wins.
     ''' </summary>
     Public Sub GetMDBname()
-        Dim Conn As Boolean
         Dim CDB As String
         CDB = SecPropPath + "\" + "Codedb.mdb"
 
@@ -83,7 +80,7 @@ Public Class _DataBases
         ' Nothing is replaced by an empty string so the parameter always carries a value.
         Mycmd.Parameters.AddWithValue("?", If(DefaultCode, ""))
         Try
-            SecPropConnect.Open() : Conn = True : Myreader = Mycmd.ExecuteReader()
+            SecPropConnect.Open() : Myreader = Mycmd.ExecuteReader()
             While Myreader.Read()
                 MatDBName = Myreader.GetString(0)
             End While
@@ -119,10 +116,8 @@ Public Class _DataBases
     ''' Tensile, 6 CircFactor, 7 Yield. A column holding "None" leaves its slot Nothing.
     ''' </summary>
     Public Function GetMaterialName(ByVal desc As String) As String()
-        Dim i As Integer
         Dim MatProperties(7) As String
         Dim Mycmd As New OleDbCommand
-        Dim Temp As Double
         Mycmd.Connection = MaterialConnect
         ' "LOAD" selects the MaterialE tables; any other value selects MaterialS.
         If LoadUnitIdent = "LOAD" Then
@@ -202,9 +197,8 @@ Public Class _DataBases
     ''' SecDBName. Both values stay 0 when no row matches, and the last matching row wins.
     ''' </summary>
     Public Function GetDimensions(ByVal NominalSize As Double) As Double()
-        Dim i As Integer
-        Dim dim1() As Double
-        ReDim dim1(1)
+        Dim Dimensions() As Double
+        ReDim Dimensions(1)
         Dim Mycmd As New OleDbCommand
         Mycmd.Connection = SecPropConnect
         If BoreUnits = "IN" Then
@@ -215,11 +209,11 @@ Public Class _DataBases
 
         Dim Myreader As OleDbDataReader = Mycmd.ExecuteReader
         While Myreader.Read()
-            dim1(0) = Myreader.GetValue(0)
-            dim1(1) = Myreader.GetValue(1)
+            Dimensions(0) = Myreader.GetValue(0)
+            Dimensions(1) = Myreader.GetValue(1)
         End While
         Myreader.Close()
-        Return dim1
+        Return Dimensions
     End Function
 
     ''' <summary>

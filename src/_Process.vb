@@ -516,13 +516,10 @@ Public Class _Process
             ByVal SeqNo As Integer, ByRef ElArr() As _ST_ElementBlock, ByVal Ei As Integer) As Integer
         Dim i As Integer = 1
         Dim Node As Integer = NodeNumber
-        Dim inx As Integer = SeqNo
         Dim NodeCache As Integer
         Dim OldEi As Integer = Ei
         Do Until i > KPElem.GetUpperBound(0)
-            If i = Ei Or KPElem(i).ElPro Then
-                i = i
-            Else
+            If i <> Ei And Not KPElem(i).ElPro Then
                 If (KPElem(i).From_Node = Node Or KPElem(i).To_Node = Node) And Not KPElem(i).ElPro Then
                     NodeCache = Node
                     If KPElem(i).From_Node = Node Then

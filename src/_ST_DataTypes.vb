@@ -19,11 +19,10 @@ Public Class _ST_DataTypes
         'as AN(TRAK[1E12,1E12,1E12]:ROTK[1E12,1E12,1E12]). This function will create an 
         'Anchor at Disconnected end points where supports/end restraints are not specified.
 
-        Dim J1, k1, l As Integer
+        Dim J1 As Integer
 
-        l = DisConInx
         ' DisConNodesArr is read from index 1 up to DisConInx.
-        For J1 = 1 To l
+        For J1 = 1 To DisConInx
             ' SupportNodeNums must already hold every supported node, so this runs only after
             ' AssignSupport has been called for all elements. Array.IndexOf throws
             ' ArgumentNullException if the array was never allocated.

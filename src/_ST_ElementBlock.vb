@@ -139,10 +139,10 @@ Public Class _ST_ElementBlock
                 Dim OD1, thk1, OD2, thk2 As Double
                 ' Both values are copied out before the swap, since the swap overwrites the pairs
                 ' in place.
-                OD1 = CType(KPElem(inx).pEtype.OD1, Double)
-                thk1 = CType(KPElem(inx).pEtype.Thk1, Double)
-                OD2 = CType(KPElem(inx).pEtype.OD2, Double)
-                thk2 = CType(KPElem(inx).pEtype.Thk2, Double)
+                OD1 = KPElem(inx).pEtype.OD1
+                thk1 = KPElem(inx).pEtype.Thk1
+                OD2 = KPElem(inx).pEtype.OD2
+                thk2 = KPElem(inx).pEtype.Thk2
                 KPElem(inx).pEtype.OD1 = OD2
                 KPElem(inx).pEtype.OD2 = OD1
                 KPElem(inx).pEtype.thk1 = thk2

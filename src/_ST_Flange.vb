@@ -5,12 +5,12 @@ Public Class _ST_Flange
     Public DType, WriteStr As String
     Public DFlag As Boolean
     Sub assign(ByVal i As Integer)
-        ' The node defaults to the second connection id. Project codes 1002, 1005 and 1006 use the
-        ' first one instead.
-        NodeNum = CType(element(i).pEtype.Conn_Id2, Integer)
+        ' The node defaults to the second connection id. The PDS, AutoPLANT and CATIA editions use
+        ' the first one instead.
+        NodeNum = element(i).pEtype.Conn_Id2
         ' For these project codes take Connecting id as Node
-        If pcode = 1002 Or pcode = 1006 Or pcode = 1005 Then
-            NodeNum = CType(element(i).pEtype.Conn_Id1, Integer)
+        If pcode = PDS2KP Or pcode = CATIA2KP Or pcode = AT2KP Then
+            NodeNum = element(i).pEtype.Conn_Id1
         End If
         Type = "WN"
         ' When DryWt is not positive, Weight stays 0 and is still written.

@@ -9,9 +9,9 @@ Public Class _ST_Force
     ''' ",FOR(10,0,-5),MOM(1,2,3)".
     ''' </summary>
     Sub assign(ByVal DTNode As Integer, ByVal SuppType As String)
-        Dim SuppDetails(), SuppDirs() As String
+        Dim SuppDetails() As String
         NodeNum = DTNode
-        SuppDetails = SuppType.Split(CType(";", Char))
+        SuppDetails = SuppType.Split(";"c)
         AssignSuppDetails(SuppDetails)
         ' Components left unset are Nothing and add nothing. The closing bracket comes only from
         ' the third value.
@@ -24,11 +24,11 @@ Public Class _ST_Force
         Dim spltValues(), SuppDirs() As String
         For i = 0 To SuppDetails.GetUpperBound(0)
             If SuppDetails(i) <> "" Then
-                spltValues = SuppDetails(i).Split(CType("(", Char))
+                spltValues = SuppDetails(i).Split("("c)
                 ' The keyword match ignores case. Entries other than FORCE or MOMENT are skipped.
                 Select Case spltValues(0).ToUpper
                     Case "FORCE"
-                        SuppDirs = spltValues(1).TrimEnd(CType(")", Char)).Split(CType(":", Char))
+                        SuppDirs = spltValues(1).TrimEnd(")"c).Split(":"c)
                         For j = 0 To SuppDirs.GetUpperBound(0)
                             ' Only the first three values are used, and any further ones are
                             ' dropped.
@@ -42,7 +42,7 @@ Public Class _ST_Force
                             End Select
                         Next
                     Case "MOMENT"
-                        SuppDirs = spltValues(1).TrimEnd(CType(")", Char)).Split(CType(":", Char))
+                        SuppDirs = spltValues(1).TrimEnd(")"c).Split(":"c)
                         For j = 0 To SuppDirs.GetUpperBound(0)
                             Select Case j
                                 Case 0

@@ -12,9 +12,9 @@ Public Class _ST_Guide
     Sub assign(ByVal DTNode As Integer, ByVal SuppType As String)
         Dim SuppDetails(), SuppDetailsArr() As String
         NodeNum = DTNode
-        SuppDetails = SuppType.Split(CType("(", Char))
+        SuppDetails = SuppType.Split("("c)
         If SuppDetails.GetUpperBound(0) > 0 Then
-            SuppDetailsArr = SuppDetails(1).TrimEnd(CType(")", Char)).Split(CType(":", Char))
+            SuppDetailsArr = SuppDetails(1).TrimEnd(")"c).Split(":"c)
             AssignSuppDetails(SuppDetailsArr)
         End If
         WriteStr = ",G" & Mu & Stiffness & Gap

@@ -24,9 +24,9 @@ Public Class _ST_Hanger
     Sub assign(ByVal i As Integer, ByVal DTNode As Integer, ByVal SuppType As String)
         Dim SuppDetails(), SuppDetailsArr() As String
         NodeNum = DTNode
-        SuppDetails = SuppType.Split(CType("(", Char))
+        SuppDetails = SuppType.Split("("c)
         If SuppDetails.GetUpperBound(0) > 0 Then
-            SuppDetailsArr = SuppDetails(1).TrimEnd(CType(")", Char)).Split(CType(":", Char))
+            SuppDetailsArr = SuppDetails(1).TrimEnd(")"c).Split(":"c)
             AssignSuppDetails(i, SuppDetailsArr)
         End If
         WriteStr = ",VS=" & Numbof_Hgrs & _
@@ -60,8 +60,8 @@ Public Class _ST_Hanger
                         If Details(j) <> "" Then
                             ' A trailing % is dropped, so "30%" gives 30. A value of zero keeps
                             ' the default 25.
-                            If Convert.ToSingle(Details(j).TrimEnd(CType("%", Char))) <> 0 Then
-                                Load_variation = CType(Details(j).TrimEnd(CType("%", Char)), Double)
+                            If Convert.ToSingle(Details(j).TrimEnd("%"c)) <> 0 Then
+                                Load_variation = CType(Details(j).TrimEnd("%"c), Double)
                             End If
                         End If
                     Case 4 'Short Range

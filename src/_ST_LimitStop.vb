@@ -14,8 +14,8 @@ Public Class _ST_LimitStop
     Sub assign(ByVal DTNode As Integer, ByVal SuppType As String)
         Dim SuppDetails(), SuppDetailsArr() As String
         NodeNum = DTNode
-        SuppDetails = SuppType.TrimEnd(CType(")", Char)).Split(CType("(", Char))
-        SuppDetailsArr = SuppDetails(1).Split(CType(":", Char))
+        SuppDetails = SuppType.TrimEnd(")"c).Split("("c)
+        SuppDetailsArr = SuppDetails(1).Split(":"c)
         AssignSuppDetails(SuppDetailsArr)
         ' LIMA, LIMY and LIMZ are applied after the field parsing, so they override any direction
         ' vector given in the fifth field.
@@ -39,7 +39,6 @@ Public Class _ST_LimitStop
     End Sub
     Private Sub AssignSuppDetails(ByVal SuppDetails() As String)
         Dim i As Byte
-        Dim SuppDirs(), SuppType() As String
         For i = 0 To SuppDetails.GetUpperBound(0)
             Select Case i
                 Case 0

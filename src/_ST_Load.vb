@@ -9,18 +9,18 @@ Public Class _ST_Load
         'Create a new Load with the Total_Loads set
         Name = CType(TotalLoads, String)
         ' T3 and P3 are taken unless DesignCond is False, in which case T1 and P1 are used.
-        T1 = CType(Loads(i).T3, Double)
-        P1 = CType(Loads(i).P3, Double)
+        T1 = Loads(i).T3
+        P1 = Loads(i).P3
         If DesignCond = False Then
-            T1 = CType(Loads(i).T1, Double)
-            P1 = CType(Loads(i).P1, Double)
+            T1 = Loads(i).T1
+            P1 = Loads(i).P1
         End If
         ' Zero or anything below NegativeTemp counts as no temperature and falls back to
         ' DefaultTemp, as in GetLoadName.
         If T1 = 0 Or T1 < NegativeTemp Then
-            T1 = CType(DefaultTemp, Double)
+            T1 = DefaultTemp
         End If
-        Specific_Gravity = CType(Loads(i).Specific_Gravity, Double)
+        Specific_Gravity = Loads(i).Specific_Gravity
     End Sub
     Sub Write()
         ' P1 is scaled in place, so each call to Write scales it again.

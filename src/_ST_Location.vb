@@ -3,14 +3,14 @@ Public Class _ST_Location
     Public DType, Dstr As String
     Public Einx As Integer
     Sub assign(ByVal i As Integer)
-        ToEnd = CType(KPData(i).To_Node, Integer)
-        DType = CType(KPData(i).pDtype.dtype, String)
-        Dstr = CType(KPData(i).pDtype.WriteStr, String)
+        ToEnd = KPData(i).To_Node
+        DType = KPData(i).pDtype.dtype
+        Dstr = KPData(i).pDtype.WriteStr
         Einx = i
         ' The leading comma is replaced by C, so ",KW" becomes ",CKW". The next check restores
         ' that case to ",KW".
         If Dstr <> "" Then
-            Dstr = ",C" & Dstr.TrimStart(CType(",", Char))
+            Dstr = ",C" & Dstr.TrimStart(","c)
         End If
         If Dstr = ",CKW" Then
             Dstr = ",KW"

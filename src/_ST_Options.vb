@@ -1,22 +1,22 @@
 Public Class _ST_Options
 
     Dim Str() As String
-    Dim Unit As String      '#56
-    Dim Axis As String      '' CR#91
+    Dim Unit As String
+    Dim Axis As String
     Dim HgrType As String
     Dim HangerTypes() As String = {"HGRA", "HGRB", "HGRC", "HGRD", "HGRE", "HGRF", "HGRG", "HGRH", _
                                    "HGRI", "HGRJ", "HGRK"}
 
     Public Sub Write()
         ' DefaultHanger must lie between 0 and 10 to index HangerTypes.
-        HgrType = HangerTypes(DefaultHanger) & ","  'CR#56
-        If LoadUnitIdent = "MLOAD" Then '#56
+        HgrType = HangerTypes(DefaultHanger) & ","
+        If LoadUnitIdent = "MLOAD" Then
             ' Only MLOAD appends ",SI"; otherwise the unit field is left out.
-            Unit = ",SI" ' special case for metric load units '#56
+            Unit = ",SI" ' special case for metric load units
         Else
-            Unit = "" ' post CP5 change to default English unit '#56
-        End If                            '#56
-        If VerticalAxis = "Z" Then '' CR#91
+            Unit = "" ' post CP5 change to default English unit
+        End If
+        If VerticalAxis = "Z" Then
             Axis = ",Z"
         Else
             Axis = ""
@@ -25,8 +25,8 @@ Public Class _ST_Options
         ' The first comment must hold a colon, as in "label : name", or Str(1) is out of range.
         Str = commentsArr(0).Split(":")
         KPfile.Write("Project Name : " & Str(1).Trim)
-        KPfile.Write(vbCrLf & "OPTIONS") '#56
-        KPfile.Write(HgrType & DefaultCode & Unit & Axis)  'CR#56
+        KPfile.Write(vbCrLf & "OPTIONS")
+        KPfile.Write(HgrType & DefaultCode & Unit & Axis)
     End Sub
 
 

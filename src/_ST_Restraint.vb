@@ -8,7 +8,6 @@ Public Class _ST_Restraint
     Public Sub assign(ByVal DTNode As Integer, ByVal SuppType As String)
         Dim RestStr() As String
         Dim SplitStr() As String
-        Dim tStr As String
         Dim i As Byte
 
         NodeNum = DTNode
@@ -17,10 +16,9 @@ Public Class _ST_Restraint
         SplitStr = SuppType.TrimEnd(")").Split("(")
 
         If SplitStr.GetUpperBound(0) > 0 Then
-            RestStr = SplitStr(1).Split(":") 'CR#51 
-            For i = 0 To RestStr.GetUpperBound(0) 'CR#51
-                tStr = RestStr(i) 'CR#51
-                Select Case tStr
+            RestStr = SplitStr(1).Split(":")
+            For i = 0 To RestStr.GetUpperBound(0)
+                Select Case RestStr(i)
                     Case "X"
                         X = 1
                     Case "Y"

@@ -97,7 +97,7 @@ Public Class _ST_Rigid
         Dim MassUnit As Double
 
         getDimenValues(i)
-        Dim RunLength1, RunLength2, RunLength3, RunLength4 As Double
+        Dim ContentsWt1, ContentsWt2, ContentsWt3, ContentsWt4 As Double
 
         ' Length and mass scale factors depend on the global load and node unit modes. Node
         ' coordinates are multiplied or divided by 25.4 only when the two modes differ. Times the
@@ -118,24 +118,24 @@ Public Class _ST_Rigid
             End If
         End If
 
-        ' Each leg is PI/4 times the bore (OD minus two walls) squared, times its length. For 3W,
-        ' RunLength4 stays 0.
+        ' The contents of each leg weigh PI/4 times the bore (OD minus two walls) squared, times its
+        ' length, specific gravity and water's density. For 3W, ContentsWt4 stays 0.
         Select Case element(i).Etype
             Case "3W"
-                RunLength1 = PI / 4 * (Decode_Dimension(OD1 - 2 * Thk1)) ^ 2 * _
+                ContentsWt1 = PI / 4 * (Decode_Dimension(OD1 - 2 * Thk1)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id1, element(i).pEtype.Conn_Id4) * Unit * Sp_Grav * 1000 * MassUnit
-                RunLength2 = PI / 4 * (Decode_Dimension(OD2 - 2 * Thk2)) ^ 2 * _
+                ContentsWt2 = PI / 4 * (Decode_Dimension(OD2 - 2 * Thk2)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id4, element(i).pEtype.Conn_Id2) * Unit * Sp_Grav * 1000 * MassUnit
-                RunLength3 = PI / 4 * (Decode_Dimension(OD3 - 2 * Thk3)) ^ 2 * _
+                ContentsWt3 = PI / 4 * (Decode_Dimension(OD3 - 2 * Thk3)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id4, element(i).pEtype.Conn_Id3) * Unit * Sp_Grav * 1000 * MassUnit
             Case "4W"
-                RunLength1 = PI / 4 * (Decode_Dimension(OD1 - 2 * Thk1)) ^ 2 * _
+                ContentsWt1 = PI / 4 * (Decode_Dimension(OD1 - 2 * Thk1)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id1, element(i).pEtype.Conn_Id5) * Unit * Sp_Grav * 1000 * MassUnit
-                RunLength2 = PI / 4 * (Decode_Dimension(OD2 - 2 * Thk2)) ^ 2 * _
+                ContentsWt2 = PI / 4 * (Decode_Dimension(OD2 - 2 * Thk2)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id5, element(i).pEtype.Conn_Id2) * Unit * Sp_Grav * 1000 * MassUnit
-                RunLength3 = PI / 4 * (Decode_Dimension(OD3 - 2 * Thk3)) ^ 2 * _
+                ContentsWt3 = PI / 4 * (Decode_Dimension(OD3 - 2 * Thk3)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id5, element(i).pEtype.Conn_Id3) * Unit * Sp_Grav * 1000 * MassUnit
-                RunLength4 = PI / 4 * (Decode_Dimension(OD4 - 2 * Thk4)) ^ 2 * _
+                ContentsWt4 = PI / 4 * (Decode_Dimension(OD4 - 2 * Thk4)) ^ 2 * _
                 PipeLength(element(i).pEtype.Conn_Id5, element(i).pEtype.Conn_Id4) * Unit * Sp_Grav * 1000 * MassUnit
         End Select
 
@@ -146,7 +146,7 @@ Public Class _ST_Rigid
             DryWt = Decode_Weight(element(i).pEtype.DryWt)
         End If
 
-        element(i).pEtype.TotalWt = RunLength1 + RunLength2 + RunLength3 + RunLength4 + DryWt
+        element(i).pEtype.TotalWt = ContentsWt1 + ContentsWt2 + ContentsWt3 + ContentsWt4 + DryWt
         element(i).pEtype.Flag = True
 
 

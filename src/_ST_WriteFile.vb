@@ -46,7 +46,7 @@ Public Class _ST_WriteFile
         ' "S,0.1,0.2,0.3" gives "0.1,0.2,0.3". With fewer than four fields nothing is written,
         ' not even the header.
         If SeismicGs = "" Then Exit Sub
-        Dim Strarr() As String = SeismicGs.Split(CChar(","))
+        Dim Strarr() As String = SeismicGs.Split(","c)
         If Strarr.Length < 4 Then Exit Sub
         'get the seismic Gs of X, Y, Z directions.
         KPfile.Write("SEISMIC")

@@ -80,12 +80,12 @@ Public Class _Support
                         End If
 
                     End If
-                    ' Exactly 7 fields carry no type. Only pcode 1002 gets the "Hanger" default;
+                    ' Exactly 7 fields carry no type. Only PDS2KP gets the "Hanger" default;
                     ' other values leave SupportType as it was.
                     If LineInfoArr.GetUpperBound(0) = 6 And PDSSuite() = True Then
                         Conn_Id1 = CInt(Decode_Double(LineInfoArr(5)))
                         Conn_Id2 = CInt(Decode_Double(LineInfoArr(6)))
-                        If pcode = 1002 Then
+                        If pcode = PDS2KP Then
                             SupportType = "Hanger"
                             AppendLogArr("Support Type is not specified for Comp. Id " & ComId & ". Hence by default support type is transfered as 'Hanger'.")
                         End If

@@ -69,7 +69,7 @@ Public Class _Tee
                 Material = LineInfoArr(4)
                 DryWt = Decode_Double(LineInfoArr(5))
                 WetWt = Decode_Double(LineInfoArr(6))
-                IntenFacAtCen = (LineInfoArr(7))
+                IntenFacAtCen = LineInfoArr(7)
                 ' Field 8 is a fallback; a non-empty field 11 replaces it.
                 InsThk = Decode_Double(LineInfoArr(8))
                 FittingType = LineInfoArr(9)

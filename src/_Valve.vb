@@ -49,10 +49,9 @@ Public Class _Valve
 
 
     ''' <summary>
-    ''' This is named in lower case, but VB ignores case, so callers may write Read. It returns
-    ''' False only when the arrive end fails CheckDimensions.
+    ''' Returns False only when the arrive end fails CheckDimensions.
     ''' </summary>
-    Public Function read(ByVal LineInfo As String) As Boolean
+    Public Function Read(ByVal LineInfo As String) As Boolean
         LineInfoArr = Split(LineInfo, ",")
 
         Select Case LineInfoArr(3).Trim
@@ -61,7 +60,7 @@ Public Class _Valve
                 DryWt = Decode_Double(LineInfoArr(5))
                 WetWt = Decode_Double(LineInfoArr(6))
                 ' Decoded to Double here, while the reducer and tee keep this field as text.
-                IntenFacAtCen = (Decode_Double(LineInfoArr(7)))
+                IntenFacAtCen = Decode_Double(LineInfoArr(7))
                 InsThk = Decode_Double(LineInfoArr(8))
                 FittingType = LineInfoArr(9)
                 InsulationWt = Decode_Double(LineInfoArr(10))

@@ -77,7 +77,7 @@ Public Class _Valve_3Way
                 WetWt = Decode_Double(LineInfoArr(6))
                 ' Decoded to Double as in _Valve, while the reducer and tee keep this field as
                 ' text.
-                IntenFacAtCen = (Decode_Double(LineInfoArr(7)))
+                IntenFacAtCen = Decode_Double(LineInfoArr(7))
                 ' Field 8 is a fallback; a non-empty field 11 replaces it.
                 InsThk = Decode_Double(LineInfoArr(8))
                 FittingType = LineInfoArr(9)
