@@ -1,5 +1,5 @@
 ''' <summary>
-''' J4: the analysis editions, started with a command line, hand the .mbf to the analysis
+''' The analysis editions, started with a command line, hand the .mbf to the analysis
 ''' program, whose stand-in writes the .mod and .res beside it.
 ''' </summary>
 Public Class CommandLineTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J5, J6, J10: the jobs that meet the licence server, whose stand-in refuses every request.
+''' The jobs that meet the licence server, whose stand-in refuses every request.
 ''' </summary>
 Public Class LicenceTests
     Implements IClassFixture(Of LicenseServerFixture)

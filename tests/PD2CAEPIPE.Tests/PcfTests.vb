@@ -1,5 +1,5 @@
 ''' <summary>
-''' J3: PCF files translated in a PCF edition, through PCF2PDN.exe's stand-in.
+''' PCF files translated in a PCF edition, through PCF2PDN.exe's stand-in.
 ''' </summary>
 Public Class PcfTests
     ''' <summary>

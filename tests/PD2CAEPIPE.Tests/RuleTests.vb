@@ -1,5 +1,5 @@
 ''' <summary>
-''' The rules the translation (J2) rests on: input checks, units, code choice, reuse of sections
+''' The rules the translation rests on: input checks, units, code choice, reuse of sections
 ''' and loads, the diameter limit, loose ends, and the readers' errors.
 ''' </summary>
 Public Class RuleTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J1: the start, as main runs it, on the shipped install folder of the PDS edition.
+''' The start, as main runs it, on the shipped install folder of the PDS edition.
 ''' </summary>
 Public Class StartTests
     <Fact>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J2: a neutral file translated into a model batch file and its log, through the steps Run takes
+''' A neutral file translated into a model batch file and its log, through the steps Run takes
 ''' after the licence check.
 ''' </summary>
 Public Class TranslateTests
