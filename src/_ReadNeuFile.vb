@@ -115,8 +115,8 @@ Public Class _ReadNeuFile
         Loop While Not LineBuf.Length > 1 And Not EOF(Findex)
         'Check for Basic Data First
 
-        Dim Array As String() = LineBuf.Split(",")
-        Identifier = Array(0).Trim()
+        Dim Fields As String() = LineBuf.Split(",")
+        Identifier = Fields(0).Trim()
 
         ' A TU line starts a pipe element.
         If UCase(Identifier.Trim) = "TU" Then Identifier = "PI" 'Optionally handling the TU Element Start of Neutral File.
@@ -264,16 +264,16 @@ Public Class _ReadNeuFile
         numcomment += 1
     End Sub
     Private Function ReadUnit() As Boolean
-        Dim Array As String() = LineBuf.Split(",")
-        If Array(0).Trim() = "UNITS" Then
+        Dim Fields As String() = LineBuf.Split(",")
+        If Fields(0).Trim() = "UNITS" Then
             ' Unrecognized unit values leave the earlier value unchanged, so the empty check below
             ' catches only units that were never set.
-            If Array(1).Trim() = "IN" Or Array(1).Trim() = "MM" Then BoreUnits = Array(1).Trim()
-            If Array(2).Trim() = "KG" Or Array(2).Trim() = "LB" Then WeightUnits = Array(2).Trim()
-            If Array.Length > 3 Then
+            If Fields(1).Trim() = "IN" Or Fields(1).Trim() = "MM" Then BoreUnits = Fields(1).Trim()
+            If Fields(2).Trim() = "KG" Or Fields(2).Trim() = "LB" Then WeightUnits = Fields(2).Trim()
+            If Fields.Length > 3 Then
                 ' A fourth field, if present and valid, overrides the weight unit taken from the
                 ' third field.
-                If Array(3).Trim() = "KG" Or Array(3).Trim() = "LB" Then WeightUnits = Array(3).Trim()
+                If Fields(3).Trim() = "KG" Or Fields(3).Trim() = "LB" Then WeightUnits = Fields(3).Trim()
             End If
 
             If BoreUnits = "" Or WeightUnits = "" Then
@@ -286,15 +286,15 @@ Public Class _ReadNeuFile
     End Function
 
     Private Sub ReadLoad()
-        Dim Array() As String = LineBuf.Split(",")
-        Select Case Array(0).Trim
+        Dim Fields() As String = LineBuf.Split(",")
+        Select Case Fields(0).Trim
             Case "MLOAD", "LOAD", "LSET"
                 ' The first identifier is kept untrimmed.
-                If LoadUnitIdent = "" Then LoadUnitIdent = Array(0)
+                If LoadUnitIdent = "" Then LoadUnitIdent = Fields(0)
                 ' Consecutive lines with the same reference add to one _Loads object. A reference
                 ' that repeats after a different one starts a new entry.
-                If LoadRef <> Array(1) Then  'Execute if the Loadref is different from the previous load ref
-                    LoadRef = Array(1)
+                If LoadRef <> Fields(1) Then  'Execute if the Loadref is different from the previous load ref
+                    LoadRef = Fields(1)
                     numloads += 1
                     ReDim Preserve Loads(numloads)
                     Loads(numloads) = New _Loads
@@ -304,17 +304,17 @@ Public Class _ReadNeuFile
         End Select
     End Sub
     Private Sub ReadCode()
-        Dim Array() As String = LineBuf.Split(",")
+        Dim Fields() As String = LineBuf.Split(",")
         ' The identifier is not trimmed, so a CODE line with leading spaces is ignored. Every
         ' field of a matching line is stored, and a later CODE line replaces an earlier one.
-        Select Case Array(0)
+        Select Case Fields(0)
             Case "CODE"
-                pipingCodeArr = Array
+                pipingCodeArr = Fields
         End Select
     End Sub
     Private Sub ReadSeismic()
-        Dim Array() As String = LineBuf.Split(",")
-        Select Case Array(0).ToUpper
+        Dim Fields() As String = LineBuf.Split(",")
+        Select Case Fields(0).ToUpper
             Case "SEISMIC"
                 ' The raw line is stored. Matching ignores case, and the last SEISMIC line wins.
                 SeismicGs = LineBuf
@@ -322,10 +322,10 @@ Public Class _ReadNeuFile
     End Sub
     Private Function ReadNodeCoord() As Boolean
         ' Node Co-ordinates
-        Dim Array() As String = LineBuf.Split(",")
-        Select Case Array(0).Trim
+        Dim Fields() As String = LineBuf.Split(",")
+        Select Case Fields(0).Trim
             Case "MNODE", "NODE"
-                Dim id As Integer = Decode_Integer(Array(1))
+                Dim id As Integer = Decode_Integer(Fields(1))
                 ' Nodes is indexed directly by node number, so the range 0 to 99999 bounds the
                 ' array size.
                 If id < 0 Or Not id < 100000 Then
@@ -338,7 +338,7 @@ Public Class _ReadNeuFile
                 Nodes(id) = New _Nodes
                 Nodes(id).read(LineBuf)
                 'Node Error Check
-                If System.Array.IndexOf(NodesArr, id) > 0 Then
+                If Array.IndexOf(NodesArr, id) > 0 Then
                     ShowError("Node number " & id & " is defined twice in the Neutral file. Check the neutral file and proceed.")
                     Return False
                 Else
@@ -349,15 +349,15 @@ Public Class _ReadNeuFile
 
                 End If
                 ' Only the first node identifier is kept, either MNODE or NODE.
-                If NodeUnitIdent = "" Then NodeUnitIdent = Array(0).Trim()
+                If NodeUnitIdent = "" Then NodeUnitIdent = Fields(0).Trim()
         End Select
         Return True
     End Function
 
     Private Function ReadLNOD() As Boolean
         'TEMPORARILY HANDLED THE LOADS USECASE AS LNOD
-        Dim Array() As String = LineBuf.Split(",")
-        Select Case Array(0).Trim
+        Dim Fields() As String = LineBuf.Split(",")
+        Select Case Fields(0).Trim
             Case "LNOD", "MLNOD"
                 numlnod += 1
                 ' The array grows one slot at a time, and the first LNOD goes to the index numlnod
@@ -374,9 +374,9 @@ Public Class _ReadNeuFile
         ' Each line in this section sets the flag and overwrites pressure and specific gravity. A
         ' line with fewer than three fields is reported by Read as error 9.
         HydroFlag = True
-        Dim Array() As String = LineBuf.Split(",")
-        HydroPress = Array(1)
-        HydroSpGravity = Array(2)
+        Dim Fields() As String = LineBuf.Split(",")
+        HydroPress = Fields(1)
+        HydroSpGravity = Fields(2)
     End Sub
 
     Function ValidNeuFile() As Boolean
