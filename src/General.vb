@@ -358,6 +358,7 @@ Module General
         DataBase.SecDBName = ""
         numlnod = 0
         HydroFlag = False
+        SeismicGs = ""
         ReDim Nodes(numnodes)
         ReDim NodesArr(numnodes)
         ReDim Loads(numloads)

@@ -31,6 +31,10 @@ Public Class TranslateTests
         Assert.Equal({"10,10000,10000,10000,5000,5000,5000"}, Section(Mbf, "ALLOWABLES"))
         Assert.Equal({"0.1,0.2,0.3"}, Section(Mbf, "SEISMIC"))
         Assert.Equal({"All Details from Plant Design Software is transfered Sucessfully to CAEPIPE."}, File.ReadAllLines(Path.ChangeExtension(Mbf, ".log")))
+        ' A second Run in the same session, of a file without a SEISMIC line, writes none.
+        Dim Second As String = Choose("tee-branch.n").Replace("\", "/")
+        Assert.Empty(Dialogs(Sub() Assert.True(Transfer())))
+        Assert.DoesNotContain("SEISMIC", File.ReadAllLines(Second))
     End Sub
 
     ''' <summary>
